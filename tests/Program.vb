@@ -1,0 +1,135 @@
+' Tests of the program's jobs, through its own forms as the program joins them (default form
+' instances). Run under Mono and Xvfb as the README says; the last line is "N passed, N failed".
+Module Program
+    ReadOnly F As Global.平方根計算.My.MyProject.MyForms = Global.平方根計算.My.MyProject.Forms
+    Dim passed, failed As Integer
+
+    Sub Check(name As String, ok As Boolean, Optional detail As String = "")
+        If ok Then passed += 1 Else failed += 1
+        Console.WriteLine(If(ok, "pass  ", "FAIL  ") & name & If(ok Or detail = "", "", ": " & detail))
+    End Sub
+
+    Sub Click(form As Form, name As String)
+        CType(form.Controls.Find(name, True)(0), Button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Sub SetText(form As Form, name As String, text As String)
+        form.Controls.Find(name, True)(0).Text = text
+    End Sub
+
+    ' True when the image has ink: some pixels darker than the white page.
+    Function Drawn(img As Image) As Boolean
+        If img Is Nothing Then Return False
+        Dim bmp As New Bitmap(img), dark = 0
+        For y = 0 To bmp.Height - 1 Step 3
+            For x = 0 To bmp.Width - 1 Step 3
+                If bmp.GetPixel(x, y).GetBrightness() < 0.5 Then dark += 1
+            Next
+        Next
+        Return dark > 20
+    End Function
+
+    Function Picture(form As Form, Optional name As String = "PictureBox1") As Image
+        Return CType(form.Controls.Find(name, True)(0), PictureBox).Image
+    End Function
+
+    ' "" when the answer equals the problem in value and is in the answer form, else the fault.
+    Function AnswerFault(dai As String, kota As String) As String
+        Try
+            Dim a = Markup.Eval(dai), b = Markup.Eval(kota)
+            If Math.Abs(a - b) > 0.000001 * Math.Max(1, Math.Abs(a)) Then Return dai & " = " & a & ", but " & kota & " = " & b
+        Catch ex As FormatException
+            Return ex.Message
+        End Try
+        Dim fault = Markup.FormError(kota)
+        If fault = "" And kota.IndexOfAny("ßáÞÝ".ToCharArray()) >= 0 Then fault = "root markup in the answer"
+        Return If(fault = "", "", kota & ": " & fault)
+    End Function
+
+    ' Each type X1…X7 of the generator gives 30 different problems, each answer right and in form.
+    Sub Generators(gen As Object, digit As Integer, letter As String)
+        For n = 1 To 7
+            Dim seen As New HashSet(Of String), fault = ""
+            For i = 1 To 600
+                CallByName(gen, "squroot" & digit & n, CallType.Method)
+                seen.Add(gen.dai)
+                If fault = "" Then fault = AnswerFault(gen.dai, gen.kota)
+            Next
+            Check(letter & n & " gives 30 different problems, answers equal and in answer form", seen.Count >= 30 And fault = "", seen.Count & " different; " & fault)
+        Next
+    End Sub
+
+    ' 計算X1, 答え and 印刷実行 of a generator: the sheets open drawn with the generator's problems.
+    Sub PrintRun(gen As Form, sheetName As String, answersName As String)
+        gen.Show()
+        Click(gen, "Button1")
+        Dim g As Object = gen
+        Check(gen.Name & " 計算1 makes 30 problems", Enumerable.Range(1, 30).All(Function(i) AnswerFault(g.mondai(i), g.monkotas(i)) = "") And Drawn(Picture(gen)))
+        Click(gen, "Button7")
+        Check(gen.Name & " 答え draws the answers", Drawn(Picture(gen, "PictureBox3")))
+        Click(gen, "Button8")
+        Dim sheet As Object = Application.OpenForms(sheetName), answers = Application.OpenForms(answersName)
+        Check(gen.Name & " 印刷実行 opens " & sheetName & " and " & answersName & " drawn", sheet IsNot Nothing AndAlso answers IsNot Nothing AndAlso Drawn(Picture(sheet)) And Drawn(Picture(answers)) And sheet.mondai(30) = g.mondai(30))
+    End Sub
+
+    ' The selection window with codes in its 30 slots makes its problem and answer sheets.
+    Sub Selection(sel As Form, sheetName As String, answersName As String, codes As String())
+        sel.Show()
+        For i = 1 To 30
+            SetText(sel, "ComboBox" & i, codes((i - 1) Mod codes.Length))
+        Next
+        Click(sel, "Button1")
+        Dim s As Object = sel, fault = ""
+        For i = 1 To 30
+            If fault = "" Then fault = AnswerFault(s.mondai(i), s.monkotas(i))
+        Next
+        Dim sheet = Application.OpenForms(sheetName), answers = Application.OpenForms(answersName)
+        Check(sel.Name & " makes " & sheetName & " and " & answersName & " from " & String.Join(" ", codes), fault = "" AndAlso sheet IsNot Nothing AndAlso answers IsNot Nothing AndAlso Drawn(Picture(sheet)) And Drawn(Picture(answers)), fault)
+    End Sub
+
+    ' A tile of the example window opens the generator on its type; tile 8 is type 7.
+    Sub ExampleTile(ex As Form, genName As String)
+        ex.Show()
+        Dim tile = ex.Controls.Find("PictureBox8", True)(0)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tile, {EventArgs.Empty})
+        Dim gen As Object = Application.OpenForms(genName)
+        Check(ex.Name & "'s tile 8 opens " & genName & " on type 7", gen IsNot Nothing AndAlso gen.monnum = 7 AndAlso Drawn(Picture(gen)))
+    End Sub
+
+    ' A code list saved by the selection window loads back into its slots.
+    Sub SaveLoad(sel As Form, codes As String())
+        sel.Show()
+        For i = 1 To 30
+            SetText(sel, "ComboBox" & i, codes(i Mod codes.Length))
+        Next
+        SetText(sel, "ComboBox37", "test" & sel.Name)
+        Click(sel, "Button8")
+        For i = 1 To 30
+            SetText(sel, "ComboBox" & i, "")
+        Next
+        SetText(sel, "ComboBox38", "test" & sel.Name)
+        Click(sel, "Button9")
+        Check(sel.Name & " loads back a saved code list", Enumerable.Range(1, 30).All(Function(i) sel.Controls.Find("ComboBox" & i, True)(0).Text = codes(i Mod codes.Length)))
+    End Sub
+
+    Function Main() As Integer
+        ' The forms keep code lists under .\dataSR11\ (and the like) of the working folder.
+        Dim work = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "work")
+        If IO.Directory.Exists(work) Then IO.Directory.Delete(work, True)
+        For Each d In {"dataSR11"}
+            IO.Directory.CreateDirectory(IO.Path.Combine(work, d))
+        Next
+        Environment.CurrentDirectory = work
+
+        ' Set A
+        Generators(F.Form11, 1, "A")
+        PrintRun(F.Form11, "Form12", "Form13")
+        Selection(F.Form15, "Form16", "Form17", {"A1", "A2", "A3", "A4", "A5", "A6", "A7"})
+        SaveLoad(F.Form15, {"A3", "A7", "A1"})
+        ExampleTile(F.Form14, "Form11")
+
+        Console.WriteLine(passed & " passed, " & failed & " failed")
+        Return If(failed = 0, 0, 1)
+    End Function
+End Module
