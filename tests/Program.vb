@@ -117,7 +117,7 @@ Module Program
         ' The forms keep code lists under .\dataSR11\ (and the like) of the working folder.
         Dim work = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "work")
         If IO.Directory.Exists(work) Then IO.Directory.Delete(work, True)
-        For Each d In {"dataSR11"}
+        For Each d In {"dataSR11", "dataSR22"}
             IO.Directory.CreateDirectory(IO.Path.Combine(work, d))
         Next
         Environment.CurrentDirectory = work
@@ -128,6 +128,13 @@ Module Program
         Selection(F.Form15, "Form16", "Form17", {"A1", "A2", "A3", "A4", "A5", "A6", "A7"})
         SaveLoad(F.Form15, {"A3", "A7", "A1"})
         ExampleTile(F.Form14, "Form11")
+
+        ' Set B
+        Generators(F.Form21, 2, "B")
+        PrintRun(F.Form21, "Form22", "Form23")
+        Selection(F.Form25, "Form26", "Form27", {"A1", "B1", "A2", "B2", "A3", "B3", "A4", "B4", "A5", "B5", "A6", "B6", "A7", "B7"})
+        SaveLoad(F.Form25, {"B3", "A7", "B1"})
+        ExampleTile(F.Form24, "Form21")
 
         Console.WriteLine(passed & " passed, " & failed & " failed")
         Return If(failed = 0, 0, 1)
