@@ -148,29 +148,29 @@ Public Class Form37
         ' spaces so the remaining passes still have something to remove. Without the padding,
         ' Remove(0, 1) would throw once st ran empty.
         For na = 1 To st.Length
-            If Left(st, 1) = "Þ" Then   '√記号
+            If Strings.Left(st, 1) = "Þ" Then   '√記号
                 sqr = True
-            ElseIf Left(st, 1) = "Ý" Then   'ルート記号終了
+            ElseIf Strings.Left(st, 1) = "Ý" Then   'ルート記号終了
                 sqr = False
-             ElseIf Left(st, 1) >= "a" And Left(st, na) < "{" Then '1文字目だけの処理（全角文字用）
-                g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + gx, yy - 6+2)        '文字出力
+             ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, na) < "{" Then '1文字目だけの処理（全角文字用）
+                g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + gx, yy - 6+2)        '文字出力
                 ' Lowercase letters use fonttype3 and sit 4 px higher. m and w advance 22 px;
                 ' other letters advance 15.
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     gx = gx + 22
                 Else
                     gx = gx + 15
                 End If
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + gx + 3, yy)        '立方（小さい３)
                 gx = gx + 12
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g.DrawString("4", fonttype2, Brushes.Black, xx + gx + 3, yy)        '4乗（小さい4)
                 gx = gx + 12
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 ' The scratch bitmap is reused, so it is cleared to white before each glyph.
                 ' Stretching the 50x100 image to 50x200 doubles the bracket's height so it spans a
                 ' stacked fraction. The copy is opaque: it whitens a 50x200 area from the
@@ -180,30 +180,30 @@ Public Class Form37
                 g.DrawImage(imag, xx + gx + 5, yy - 12, 50, 200)
                 gx = gx + 11
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 gx2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gx2.DrawString(")", fonttype1, Brushes.Black, -4, 0)        '文字出力
                 g.DrawImage(imag, xx + gx + 3, yy - 12, 50, 200)
                 gx = gx + 14 - 5 + 3
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 gx2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gx2.DrawString("{", fonttype1, Brushes.Black, -7, 0)        '文字出力
                 g.DrawImage(imag, xx + gx + 5, yy - 12, 50, 200)
                 gx = gx + 11
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 gx2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gx2.DrawString("}", fonttype1, Brushes.Black, -4, 0)        '文字出力
                 g.DrawImage(imag, xx + gx + 3, yy - 12, 50, 200)
                 gx = gx + 14 - 5 + 3
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "&" Then   '√記号
+            ElseIf Strings.Left(st, 1) = "&" Then   '√記号
                 ' The token has the form &text&: the text is drawn after a √ with an overline. For
                 ' "12", the pen moves 2*16+24 = 56 px, and the bar covers the last 32 px.
                 st = st.Remove(0, 1) + "   "
                 mojisu = st.IndexOf("&")
-                mozi1 = Left(st, mojisu)
+                mozi1 = Strings.Left(st, mojisu)
                 sp = ""
                 For na2 = 1 To mozi1.Length + 2
                     sp = sp + " "
@@ -218,12 +218,12 @@ Public Class Form37
                 gyy = gyy + mozi1.Length + 1
                 g.DrawLine(pen1b, xx + gx - mozi1.Length * 16, yy + 1, xx + gx, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 ' The token @text@ draws the text as one unit at 16 px per character, with no root
                 ' sign.
                 st = st.Remove(0, 1) + "   "
                 mojisu = st.IndexOf("@")
-                mozi1 = Left(st, mojisu)
+                mozi1 = Strings.Left(st, mojisu)
                 sp = ""
                 For na2 = 1 To mozi1.Length + 2
                     sp = sp + " "
@@ -232,11 +232,11 @@ Public Class Form37
                 g.DrawString(mozi1, fonttype1, Brushes.Black, xx + gx + 3, yy)        '文字出力
                 gx = gx + mozi1.Length * 16
                 gyy = gyy + mozi1.Length
-            ElseIf Left(st, 1) = "¢" Then   '(√)
+            ElseIf Strings.Left(st, 1) = "¢" Then   '(√)
                 ' The token ¢text¢ is drawn like @text@, with an arc added over it.
                 st = st.Remove(0, 1) + "   "
                 mojisu = st.IndexOf("¢")
-                mozi1 = Left(st, mojisu)
+                mozi1 = Strings.Left(st, mojisu)
                 sp = ""
                 For na2 = 1 To mozi1.Length + 2
                     sp = sp + " "
@@ -246,25 +246,25 @@ Public Class Form37
                 gx = gx + mozi1.Length * 16
                 gyy = gyy + mozi1.Length
                 g.DrawArc(pen1b, gx - mozi1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
-            ElseIf Left(st, 1) = "Æ" Then   '複合√記号(+-)
+            ElseIf Strings.Left(st, 1) = "Æ" Then   '複合√記号(+-)
                 g.DrawString("+", fonttype1, Brushes.Black, xx + gx + 3, yy - 2)        '文字出力
                 g.DrawString("-", fonttype1, Brushes.Black, xx + gx + 3, yy + 8)        '文字出力
                 gx = gx + 17
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "^" Then   '2乗(全)
+            ElseIf Strings.Left(st, 1) = "^" Then   '2乗(全)
                 g.DrawString("2", fonttype2, Brushes.Black, xx + gx + 3, yy)        '2乗（小さい2)
                 gx = gx + 12
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Ò" Then   '2乗(小)
+            ElseIf Strings.Left(st, 1) = "Ò" Then   '2乗(小)
                 g.DrawString("2", fonttype2, Brushes.Black, xx + gx + 3, yy - 12)        '2乗（小さい2)
                 gx = gx + 12
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Ó" Then   '3乗(小)
+            ElseIf Strings.Left(st, 1) = "Ó" Then   '3乗(小)
                 g.DrawString("3", fonttype2, Brushes.Black, xx + gx + 3, yy - 12)        '3乗（小さい3)
                 gx = gx + 12
                 gyy = gyy + 1
 
-            ElseIf Left(st, 1) = "¶" Then 'ルートの境界線
+            ElseIf Strings.Left(st, 1) = "¶" Then 'ルートの境界線
                 gx2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gx2.DrawString("√", fonttype1, Brushes.Black, -7, 0)        '文字出力
                 g.DrawImage(imag, xx + gx + 5, yy - 12, 50, 180)
@@ -276,13 +276,13 @@ Public Class Form37
                 ' after it in the same string never gets that overline.
                 hituyou = True
                 X = xx + gx + 3
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) + "  "
                 mojisu = st.IndexOf("/")
-                mozi1 = Left(st, mojisu)
+                mozi1 = Strings.Left(st, mojisu)
                 st = st.Remove(0, mojisu + 1) + "                   　  "
                 mojisu = st.IndexOf("#")
-                mozi2 = Left(st, mojisu)
+                mozi2 = Strings.Left(st, mojisu)
                 st = st.Remove(0, mojisu) + "                    　 "
                 gx = gx + 2
                 ' A zero numerator is tested first, so #0/5# prints just 0. A denominator of 1
@@ -453,17 +453,17 @@ Public Class Form37
                     hituyou = False
                 End If
             Else   '1文字目だけの処理
-                g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + gx, yy)        '文字出力
+                g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + gx, yy)        '文字出力
                 ' A character whose Shift_JIS byte count equals its length counts as half-width
                 ' (14 px, 1 unit); otherwise it counts as full-width (28 px, 2 units). ° lands in
                 ' the full-width branch but advances only 12 px. Characters Shift_JIS cannot
                 ' encode become a single ? byte under the default fallback and so count as
                 ' half-width.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     gx = gx + 14
                     gyy = gyy + 1
                 Else '全角文字
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         gx = gx + 12
                     Else
                         gx = gx + 28
@@ -511,50 +511,50 @@ Public Class Form37
         gyy = 0
 
         For na = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, na) <= "z" Then '1文字目だけの処理（全角文字用）
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + gx, yy - 6+2)        '文字出力
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, na) <= "z" Then '1文字目だけの処理（全角文字用）
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + gx, yy - 6+2)        '文字出力
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     gx = gx + 22
                 Else
                     gx = gx + 15
                 End If
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + gx + 3, yy)        '立方（小さい３)
                 gx = gx + 12
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g3.DrawString("4", fonttype2, Brushes.Black, xx + gx + 3, yy)        '4乗（小さい4)
                 gx = gx + 12
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 gx2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gx2.DrawString("(", fonttype1, Brushes.Black, -7, 0)        '文字出力
                 g3.DrawImage(imag, xx + gx + 5, yy - 12, 50, 200)
                 gx = gx + 11
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 gx2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gx2.DrawString(")", fonttype1, Brushes.Black, -4, 0)        '文字出力
                 g3.DrawImage(imag, xx + gx + 3, yy - 12, 50, 200)
                 gx = gx + 14 - 5 + 3
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 gx2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gx2.DrawString("{", fonttype1, Brushes.Black, -7, 0)        '文字出力
                 g3.DrawImage(imag, xx + gx + 5, yy - 12, 50, 200)
                 gx = gx + 11
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 gx2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gx2.DrawString("}", fonttype1, Brushes.Black, -4, 0)        '文字出力
                 g3.DrawImage(imag, xx + gx + 3, yy - 12, 50, 200)
                 gx = gx + 14 - 5 + 3
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "&" Then   '√記号
+            ElseIf Strings.Left(st, 1) = "&" Then   '√記号
                 st = st.Remove(0, 1) + "   "
                 mojisu = st.IndexOf("&")
-                mozi1 = Left(st, mojisu)
+                mozi1 = Strings.Left(st, mojisu)
                 sp = ""
                 For na2 = 1 To mozi1.Length + 2
                     sp = sp + " "
@@ -566,10 +566,10 @@ Public Class Form37
                 gyy = gyy + mozi1.Length + 1
                 g3.DrawLine(pen1b, xx + gx - mozi1.Length * 16, yy + 1, xx + gx, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) + "   "
                 mojisu = st.IndexOf("@")
-                mozi1 = Left(st, mojisu)
+                mozi1 = Strings.Left(st, mojisu)
                 sp = ""
                 For na2 = 1 To mozi1.Length + 2
                     sp = sp + " "
@@ -578,10 +578,10 @@ Public Class Form37
                 g3.DrawString(mozi1, fonttype1, Brushes.Black, xx + gx + 3, yy)        '文字出力
                 gx = gx + mozi1.Length * 16
                 gyy = gyy + mozi1.Length
-            ElseIf Left(st, 1) = "¢" Then   '(√)
+            ElseIf Strings.Left(st, 1) = "¢" Then   '(√)
                 st = st.Remove(0, 1) + "   "
                 mojisu = st.IndexOf("¢")
-                mozi1 = Left(st, mojisu)
+                mozi1 = Strings.Left(st, mojisu)
                 sp = ""
                 For na2 = 1 To mozi1.Length + 2
                     sp = sp + " "
@@ -591,30 +591,30 @@ Public Class Form37
                 gx = gx + mozi1.Length * 16
                 gyy = gyy + mozi1.Length
                 g3.DrawArc(pen1b, gx - mozi1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
-            ElseIf Left(st, 1) = "Æ" Then   '複合√記号(+-)
+            ElseIf Strings.Left(st, 1) = "Æ" Then   '複合√記号(+-)
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + gx + 3, yy - 2)        '文字出力
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + gx + 3, yy + 8)        '文字出力
                 gx = gx + 17
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "^" Then   '2乗(全)
+            ElseIf Strings.Left(st, 1) = "^" Then   '2乗(全)
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + gx + 3, yy)        '2乗（小さい2)
                 gx = gx + 12
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Ò" Then   '2乗(小)
+            ElseIf Strings.Left(st, 1) = "Ò" Then   '2乗(小)
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + gx + 3, yy - 12)        '2乗（小さい2)
                 gx = gx + 12
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "Ó" Then   '3乗(小)
+            ElseIf Strings.Left(st, 1) = "Ó" Then   '3乗(小)
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + gx + 3, yy - 12)        '3乗（小さい3)
                 gx = gx + 12
                 gyy = gyy + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) + "  "
                 mojisu = st.IndexOf("/")
-                mozi1 = Left(st, mojisu)
+                mozi1 = Strings.Left(st, mojisu)
                 st = st.Remove(0, mojisu + 1) + "                   　  "
                 mojisu = st.IndexOf("#")
-                mozi2 = Left(st, mojisu)
+                mozi2 = Strings.Left(st, mojisu)
                 st = st.Remove(0, mojisu) + "                    　 "
                 gx = gx + 2
                 If mozi1 = "0" Then
@@ -727,12 +727,12 @@ Public Class Form37
                     gyy = gyy + mozi1.ToString.Length + 1
                 End If
             Else   '1文字目だけの処理
-                g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + gx, yy)        '文字出力
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + gx, yy)        '文字出力
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     gx = gx + 14
                     gyy = gyy + 1
                 Else '全角文字
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         gx = gx + 12
                     Else
                         gx = gx + 28

@@ -117,7 +117,7 @@ Module Program
         ' The forms keep code lists under .\dataSR11\ (and the like) of the working folder.
         Dim work = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "work")
         If IO.Directory.Exists(work) Then IO.Directory.Delete(work, True)
-        For Each d In {"dataSR11", "dataSR22"}
+        For Each d In {"dataSR11", "dataSR22", "dataSR33"}
             IO.Directory.CreateDirectory(IO.Path.Combine(work, d))
         Next
         Environment.CurrentDirectory = work
@@ -135,6 +135,13 @@ Module Program
         Selection(F.Form25, "Form26", "Form27", {"A1", "B1", "A2", "B2", "A3", "B3", "A4", "B4", "A5", "B5", "A6", "B6", "A7", "B7"})
         SaveLoad(F.Form25, {"B3", "A7", "B1"})
         ExampleTile(F.Form24, "Form21")
+
+        ' Set C
+        Generators(F.Form31, 3, "C")
+        PrintRun(F.Form31, "Form32", "Form33")
+        Selection(F.Form35, "Form36", "Form37", {"C1", "A1", "B2", "C2", "C3", "A3", "C4", "B4", "C5", "C6", "B6", "C7"})
+        SaveLoad(F.Form35, {"C3", "A7", "B1"})
+        ExampleTile(F.Form34, "Form31")
 
         Console.WriteLine(passed & " passed, " & failed & " failed")
         Return If(failed = 0, 0, 1)
