@@ -205,29 +205,29 @@ Public Class Form43
 
             ' "Þ" and "Ý" only set or clear flg; they draw nothing and do not advance. flg lowers
             ' denominator characters by 4 px.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 flg = True
 
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 flg = False
-            ElseIf Left(st, 1) >= "a" And Left(st, i) < "{" Then    'アルファベット
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then    'アルファベット
                 ' Lower-case letters use fonttype3. "m" and "w" advance 22 px, the others 15, and
                 ' each counts one unit toward the wrap limit.
-                g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + kazu6, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + kazu6, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     kazu6 = kazu6 + 22
                 Else
                     kazu6 = kazu6 + 15
                 End If
                 kazu7 = kazu7 + 1
 
-            ElseIf Left(st, 1) = "~" Then   'まてない
+            ElseIf Strings.Left(st, 1) = "~" Then   'まてない
                 g.DrawString("3", fonttype2, Brushes.Black, xx + kazu6 + 3, yy)
                 kazu6 = kazu6 + 12
                 kazu7 = kazu7 + 1
 
 
-            ElseIf Left(st, 1) = "Í" Then '(
+            ElseIf Strings.Left(st, 1) = "Í" Then '(
                 ' The scratch image is cleared to white on every use and then drawn at 50×200,
                 ' doubling the bracket's height so it spans a stacked fraction. That drawing is
                 ' opaque, so it blanks a 50×200 px block and covers anything drawn there before.
@@ -238,7 +238,7 @@ Public Class Form43
 
                 kazu6 = kazu6 + 11
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString(")", fonttype1, Brushes.Black, -4, 0)
 
@@ -246,7 +246,7 @@ Public Class Form43
 
                 kazu6 = kazu6 + 14 - 5 + 3
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("{", fonttype1, Brushes.Black, -7, 0)
 
@@ -254,7 +254,7 @@ Public Class Form43
 
                 kazu6 = kazu6 + 11
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("}", fonttype1, Brushes.Black, -4, 0)
 
@@ -262,7 +262,7 @@ Public Class Form43
 
                 kazu6 = kazu6 + 14 - 5 + 3
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "&" Then '√&　は方人を表す
+            ElseIf Strings.Left(st, 1) = "&" Then '√&　は方人を表す
                 ' The leading "&" is dropped and three spaces are appended. Together with the
                 ' bun.Length + 2 spaces added below, this keeps st from running empty. The loop
                 ' still runs stt.Length times while this token uses up bun.Length + 2 characters
@@ -271,7 +271,7 @@ Public Class Form43
                 ' The token must be closed by a second "&". Otherwise IndexOf returns -1 and Left
                 ' throws on the negative length.
                 kazu0 = st.IndexOf("&")
-                bun = Left(st, kazu0)
+                bun = Strings.Left(st, kazu0)
                 bunt = ""
                 For it As Integer = 1 To bun.Length + 2
                     bunt = bunt & " "
@@ -287,10 +287,10 @@ Public Class Form43
                 kazu7 = kazu7 + bun.Length + 1
                 g.DrawLine(pen1b, xx + kazu6 - (bun.Length * 16), yy + 1, xx + kazu6, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 kazu0 = st.IndexOf("@")
-                bun = Left(st, kazu0)
+                bun = Strings.Left(st, kazu0)
                 bunt = ""
                 For it As Integer = 1 To bun.Length + 2
                     bunt = bunt & " "
@@ -299,10 +299,10 @@ Public Class Form43
                 g.DrawString(bun, fonttype1, Brushes.Black, xx + kazu6 + 3, yy)
                 kazu6 = kazu6 + bun.Length * 16
                 kazu7 = kazu7 + bun.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 kazu0 = st.IndexOf("¢")
-                bun = Left(st, kazu0)
+                bun = Strings.Left(st, kazu0)
                 bunt = ""
                 For it As Integer = 1 To bun.Length + 2
                     bunt = bunt & " "
@@ -315,28 +315,28 @@ Public Class Form43
                 ' so this is the top half of a 24×10 ellipse.
                 g.DrawArc(pen1b, kazu6 - (bun.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
 
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' ± is built from a "+" and a "-" drawn 10 px apart.
                 g.DrawString("+", fonttype1, Brushes.Black, xx + kazu6 + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + kazu6 + 3, yy + 8)
                 kazu6 = kazu6 + 17
                 kazu7 = kazu7 + 1
 
-            ElseIf Left(st, 1) = "^" Then   'のぼり2
+            ElseIf Strings.Left(st, 1) = "^" Then   'のぼり2
                 ' "^" and "~" draw a small 2 or 3 on the text line. "Ò" and "Ó" draw it 12 px
                 ' higher.
                 g.DrawString("2", fonttype2, Brushes.Black, xx + kazu6 + 3, yy)
                 kazu6 = kazu6 + 12
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "Ò" Then   '上げ２
+            ElseIf Strings.Left(st, 1) = "Ò" Then   '上げ２
                 g.DrawString("2", fonttype2, Brushes.Black, xx + kazu6 + 3, yy - 12)
                 kazu6 = kazu6 + 12
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "Ó" Then   '上げ３
+            ElseIf Strings.Left(st, 1) = "Ó" Then   '上げ３
                 g.DrawString("3", fonttype2, Brushes.Black, xx + kazu6 + 3, yy - 12)
                 kazu6 = kazu6 + 12
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "¶" Then
+            ElseIf Strings.Left(st, 1) = "¶" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("√", fonttype1, Brushes.Black, -7, 0)
 
@@ -346,16 +346,16 @@ Public Class Form43
                 kazu7 = kazu7 + 1
                 flgti = True
                 szx = xx + kazu6 + 3
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' Fraction token "#numerator/denominator#". Both the "/" and the closing "#" are
                 ' required, since a missing one gives IndexOf = -1 and Left throws. The spaces
                 ' appended here and below keep the pass count covered, as with "&".
                 st = st.Remove(0, 1) + "  "
                 kazu0 = st.IndexOf("/")
-                bun = Left(st, kazu0)
+                bun = Strings.Left(st, kazu0)
                 st = st.Remove(0, kazu0 + 1) + "                   　  "
                 kazu0 = st.IndexOf("#")
-                bunn = Left(st, kazu0)
+                bunn = Strings.Left(st, kazu0)
                 ' st now starts with the closing "#", which the Remove at the end of the pass
                 ' drops.
                 st = st.Remove(0, kazu0) + "                    　 "
@@ -577,15 +577,15 @@ Public Class Form43
                 End If
 
             Else
-                g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + kazu6, yy)
+                g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + kazu6, yy)
                 ' A character that is one byte in Shift_JIS advances 14 px and counts 1 unit. A
                 ' two-byte character advances 28 px and counts 2, except "°", which advances only
                 ' 12.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     kazu6 = kazu6 + 14
                     kazu7 = kazu7 + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         kazu6 = kazu6 + 12
                     Else
                         kazu6 = kazu6 + 28
@@ -655,22 +655,22 @@ Public Class Form43
 
         For i As Integer = 1 To st.Length
 
-            If Left(st, 1) >= "a" And Left(st, i) <= "z" Then    'アルファベット
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + kazu6, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then    'アルファベット
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + kazu6, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     kazu6 = kazu6 + 22
                 Else
                     kazu6 = kazu6 + 15
                 End If
                 kazu7 = kazu7 + 1
 
-            ElseIf Left(st, 1) = "~" Then   'まてない
+            ElseIf Strings.Left(st, 1) = "~" Then   'まてない
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + kazu6 + 3, yy)
                 kazu6 = kazu6 + 12
                 kazu7 = kazu7 + 1
 
 
-            ElseIf Left(st, 1) = "Í" Then '(
+            ElseIf Strings.Left(st, 1) = "Í" Then '(
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("(", fonttype1, Brushes.Black, -7, 0)
 
@@ -678,7 +678,7 @@ Public Class Form43
 
                 kazu6 = kazu6 + 11
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString(")", fonttype1, Brushes.Black, -4, 0)
 
@@ -686,7 +686,7 @@ Public Class Form43
 
                 kazu6 = kazu6 + 14 - 5 + 3
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("{", fonttype1, Brushes.Black, -7, 0)
 
@@ -694,7 +694,7 @@ Public Class Form43
 
                 kazu6 = kazu6 + 11
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("}", fonttype1, Brushes.Black, -4, 0)
 
@@ -702,10 +702,10 @@ Public Class Form43
 
                 kazu6 = kazu6 + 14 - 5 + 3
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "&" Then '√&　は方人を表す
+            ElseIf Strings.Left(st, 1) = "&" Then '√&　は方人を表す
                 st = st.Remove(0, 1) & "   "
                 kazu0 = st.IndexOf("&")
-                bun = Left(st, kazu0)
+                bun = Strings.Left(st, kazu0)
                 bunt = ""
                 For it As Integer = 1 To bun.Length + 2
                     bunt = bunt & " "
@@ -717,10 +717,10 @@ Public Class Form43
                 kazu7 = kazu7 + bun.Length + 1
                 g3.DrawLine(pen1b, xx + kazu6 - (bun.Length * 16), yy + 1, xx + kazu6, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 kazu0 = st.IndexOf("@")
-                bun = Left(st, kazu0)
+                bun = Strings.Left(st, kazu0)
                 bunt = ""
                 For it As Integer = 1 To bun.Length + 2
                     bunt = bunt & " "
@@ -729,10 +729,10 @@ Public Class Form43
                 g3.DrawString(bun, fonttype1, Brushes.Black, xx + kazu6 + 3, yy)
                 kazu6 = kazu6 + bun.Length * 16
                 kazu7 = kazu7 + bun.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 kazu0 = st.IndexOf("¢")
-                bun = Left(st, kazu0)
+                bun = Strings.Left(st, kazu0)
                 bunt = ""
                 For it As Integer = 1 To bun.Length + 2
                     bunt = bunt & " "
@@ -743,31 +743,31 @@ Public Class Form43
                 kazu7 = kazu7 + bun.Length
                 g3.DrawArc(pen1b, kazu6 - (bun.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
 
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + kazu6 + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + kazu6 + 3, yy + 8)
                 kazu6 = kazu6 + 17
                 kazu7 = kazu7 + 1
 
-            ElseIf Left(st, 1) = "^" Then   'のぼり2
+            ElseIf Strings.Left(st, 1) = "^" Then   'のぼり2
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + kazu6 + 3, yy)
                 kazu6 = kazu6 + 12
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "Ò" Then   '上げ２
+            ElseIf Strings.Left(st, 1) = "Ò" Then   '上げ２
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + kazu6 + 3, yy - 12)
                 kazu6 = kazu6 + 12
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "Ó" Then   '上げ３
+            ElseIf Strings.Left(st, 1) = "Ó" Then   '上げ３
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + kazu6 + 3, yy - 12)
                 kazu6 = kazu6 + 12
                 kazu7 = kazu7 + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) + "  "
                 kazu0 = st.IndexOf("/")
-                bun = Left(st, kazu0)
+                bun = Strings.Left(st, kazu0)
                 st = st.Remove(0, kazu0 + 1) + "                   　  "
                 kazu0 = st.IndexOf("#")
-                bunn = Left(st, kazu0)
+                bunn = Strings.Left(st, kazu0)
                 st = st.Remove(0, kazu0) + "                    　 "
 
                 kazu6 = kazu6 + 2
@@ -914,12 +914,12 @@ Public Class Form43
                 End If
 
             Else
-                g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + kazu6, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + kazu6, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     kazu6 = kazu6 + 14
                     kazu7 = kazu7 + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         kazu6 = kazu6 + 12
                     Else
                         kazu6 = kazu6 + 28

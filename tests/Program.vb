@@ -117,7 +117,7 @@ Module Program
         ' The forms keep code lists under .\dataSR11\ (and the like) of the working folder.
         Dim work = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "work")
         If IO.Directory.Exists(work) Then IO.Directory.Delete(work, True)
-        For Each d In {"dataSR11", "dataSR22", "dataSR33"}
+        For Each d In {"dataSR11", "dataSR22", "dataSR33", "dataSR44"}
             IO.Directory.CreateDirectory(IO.Path.Combine(work, d))
         Next
         Environment.CurrentDirectory = work
@@ -142,6 +142,13 @@ Module Program
         Selection(F.Form35, "Form36", "Form37", {"C1", "A1", "B2", "C2", "C3", "A3", "C4", "B4", "C5", "C6", "B6", "C7"})
         SaveLoad(F.Form35, {"C3", "A7", "B1"})
         ExampleTile(F.Form34, "Form31")
+
+        ' Set D
+        Generators(F.Form41, 4, "D")
+        PrintRun(F.Form41, "Form42", "Form43")
+        Selection(F.Form45, "Form46", "Form47", {"D1", "A2", "D2", "B3", "D3", "C4", "D4", "D5", "D6", "D7"})
+        SaveLoad(F.Form45, {"D3", "C7", "A1"})
+        ExampleTile(F.Form44, "Form41")
 
         Console.WriteLine(passed & " passed, " & failed & " failed")
         Return If(failed = 0, 0, 1)
