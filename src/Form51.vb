@@ -867,10 +867,10 @@ Public Class Form51
                     If su5 = 1 Then
                         kota = sub1.ToString
                     Else
-                        If su4 = 1 Then
+                        If sub1 = 1 Then
                             kota = "&" + su5.ToString + "&"
                         Else
-                            If su4 = -1 Then
+                            If sub1 = -1 Then
                                 kota = "-&" + su5.ToString + "&"
                             Else
                                 kota = sub1.ToString + "&" + su5.ToString + "&"

@@ -134,61 +134,61 @@ Public Class Form52
         For i = 1 To st.Length
             ' "Þ" and "Ý" only switch su3 and draw nothing. Each still uses one character of st
             ' and one pass of the loop.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 su3 = True
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 su3 = False
-            ElseIf Left(st, 1) >= "a" And Left(st, i) < "{" Then
-                g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + ma, yy - 6 + 2)
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then
+                g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ma, yy - 6 + 2)
                 ' "m" and "w" are wider in the italic font, so they get 22 px instead of 15.
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ma = ma + 22
                 Else
                     ma = ma + 15
                 End If
                 sum = sum + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + ma + 3, yy)
                 ma = ma + 12
                 sum = sum + 1
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g.DrawString("4", fonttype2, Brushes.Black, xx + ma + 3, yy)
                 ma = ma + 12
                 sum = sum + 1
 
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(gg, xx + ma + 5, yy - 12, 50, 200)
                 ma = ma + 11
                 sum = sum + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(gg, xx + ma + 3, yy - 12, 50, 200)
                 ma = ma + 14 - 5 + 3
                 sum = sum + 1
 
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(gg, xx + ma + 5, yy - 12, 50, 200)
                 ma = ma + 11
                 sum = sum + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(gg, xx + ma + 3, yy - 12, 50, 200)
                 ma = ma + 14 - 5 + 3
                 sum = sum + 1
 
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 ' Every opening marker needs a matching closing one; without it IndexOf returns -1
                 ' and Left throws on the negative length. After these two removals the closing
                 ' marker is left at the front for the removal at the end of the pass.
                 st = st.Remove(0, 1) & "   "
                 nn = st.IndexOf("&")
-                nn3 = Left(st, nn)
+                nn3 = Strings.Left(st, nn)
                 Dim nn4 As String = ""
                 For i3 As Integer = 1 To nn3.Length + 2
                     nn4 = nn4 & " "
@@ -202,12 +202,12 @@ Public Class Form52
                 sum = sum + nn3.Length + 1
                 g.DrawLine(pen1b, xx + ma - nn3.Length * 16, +yy + 1, xx + ma, +yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 ' The enclosed run is drawn as one string and advances 16 px per character,
                 ' without checking each character's width.
                 st = st.Remove(0, 1) & "   "
                 nn = st.IndexOf("@")
-                nn3 = Left(st, nn)
+                nn3 = Strings.Left(st, nn)
                 Dim nn4 As String = ""
                 For i2 As Integer = 1 To nn3.Length + 2
                     nn4 = nn4 & " "
@@ -217,10 +217,10 @@ Public Class Form52
                 ma = ma + nn3.Length * 16
                 sum = sum + nn3.Length
 
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 nn = st.IndexOf("¢")
-                nn3 = Left(st, nn)
+                nn3 = Strings.Left(st, nn)
                 Dim nn4 As String = ""
                 For i2 As Integer = 1 To nn3.Length + 2
                     nn4 = nn4 & " "
@@ -230,24 +230,24 @@ Public Class Form52
                 ma = ma + nn3.Length * 16
                 sum = sum + nn3.Length
                 g.DrawArc(pen1b, ma - nn3.Length * 8 - 8, +yy - 2, 24, 10, 185, 170)
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g.DrawString("+", fonttype1, Brushes.Black, xx + ma + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + ma + 3, yy + 8)
                 ma = ma + 17
                 sum = sum + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + ma + 3, yy)
                 ma = ma + 12
                 sum = sum + 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + ma + 3, yy - 12)
                 ma = ma + 12
                 sum = sum + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + ma + 3, yy - 12)
                 ma = ma + 12
                 sum = sum + 1
-            ElseIf Left(st, 1) = "¶" Then
+            ElseIf Strings.Left(st, 1) = "¶" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(gg, xx + ma + 5, yy - 12, 50, 180)
@@ -256,7 +256,7 @@ Public Class Form52
                 sum = sum + 1
                 su4 = True
                 suu = xx + ma + 3
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' Fraction markup: the numerator runs up to "/" and the denominator up to the
                 ' closing "#". A numerator of "0" prints just 0, and a denominator of "1" prints
                 ' the numerator inline. Anything else is stacked, with the numerator at yy - 12,
@@ -264,10 +264,10 @@ Public Class Form52
                 st = st.Remove(0, 1) & "  "
                 Dim co As String
                 nn = st.IndexOf("/")
-                Dim ko As String = Left(st, nn)
+                Dim ko As String = Strings.Left(st, nn)
                 st = st.Remove(0, nn + 1) & "                   　  "
                 nn = st.IndexOf("#")
-                Dim kos As String = Left(st, nn)
+                Dim kos As String = Strings.Left(st, nn)
                 st = st.Remove(0, nn) & "                    　 "
                 ma = ma + 2
                 If ko = "0" Then
@@ -484,16 +484,16 @@ Public Class Form52
                 End If
 
             Else
-                g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + ma, yy)
+                g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + ma, yy)
                 ' Shift_JIS gives one byte for half-width characters and two for full-width ones.
                 ' Half-width characters advance 14 px and count 1; full-width ones advance 28 px
                 ' and count 2. "°" is double-byte there but narrow, hence 12 px.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     ma = ma + 14
                     sum = sum + 1
 
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         ma = ma + 12
                     Else
                         ma = ma + 28
@@ -552,53 +552,53 @@ Public Class Form52
         Dim k, kk, kkk As Integer
         Dim kaifuk As Integer
         For i = 1 To St.Length
-            If Left(St, 1) >= "a" And Left(St, i) <= "z" Then
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + ma, yy - 6 + 2)
-                If Left(St, 1) = "m" Or Left(St, 1) = "w" Then
+            If Strings.Left(St, 1) >= "a" And Strings.Left(St, i) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ma, yy - 6 + 2)
+                If Strings.Left(St, 1) = "m" Or Strings.Left(St, 1) = "w" Then
                     ma = ma + 22
                 Else
                     ma = ma + 15
                 End If
                 sum = sum + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + ma + 3, yy)
                 ma = ma + 12
                 sum = sum + 1
-            ElseIf Left(St, 1) = "¡" Then
+            ElseIf Strings.Left(St, 1) = "¡" Then
                 g3.DrawString("4", fonttype2, Brushes.Black, xx + ma + 3, yy)
                 ma = ma + 12
                 sum = sum + 1
 
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(gg, xx + ma + 5, yy - 12, 50, 200)
                 ma = ma + 11
                 sum = sum + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(gg, xx + ma + 3, yy - 12, 50, 200)
                 ma = ma + 14 - 5 + 3
                 sum = sum + 1
 
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(gg, xx + ma + 5, yy - 12, 50, 200)
                 ma = ma + 11
                 sum = sum + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(gg, xx + ma + 3, yy - 12, 50, 200)
                 ma = ma + 14 - 5 + 3
                 sum = sum + 1
 
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 nn = st.IndexOf("&")
-                nn3 = Left(st, nn)
+                nn3 = Strings.Left(st, nn)
                 Dim nn4 As String = ""
                 For i3 As Integer = 1 To nn3.Length + 2
                     nn4 = nn4 & " "
@@ -610,10 +610,10 @@ Public Class Form52
                 sum = sum + nn3.Length + 1
                 g3.DrawLine(pen1b, xx + ma - nn3.Length * 16, +yy + 1, xx + ma, +yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 nn = st.IndexOf("@")
-                nn3 = Left(st, nn)
+                nn3 = Strings.Left(st, nn)
                 Dim nn4 As String = ""
                 For i2 As Integer = 1 To nn3.Length + 2
                     nn4 = nn4 & " "
@@ -623,10 +623,10 @@ Public Class Form52
                 ma = ma + nn3.Length * 16
                 sum = sum + nn3.Length
 
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 nn = st.IndexOf("¢")
-                nn3 = Left(st, nn)
+                nn3 = Strings.Left(st, nn)
                 Dim nn4 As String = ""
                 For i2 As Integer = 1 To nn3.Length + 2
                     nn4 = nn4 & " "
@@ -636,31 +636,31 @@ Public Class Form52
                 ma = ma + nn3.Length * 16
                 sum = sum + nn3.Length
                 g3.DrawArc(pen1b, ma - nn3.Length * 8 - 8, +yy - 2, 24, 10, 185, 170)
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + ma + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + ma + 3, yy + 8)
                 ma = ma + 17
                 sum = sum + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + ma + 3, yy)
                 ma = ma + 12
                 sum = sum + 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + ma + 3, yy - 12)
                 ma = ma + 12
                 sum = sum + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + ma + 3, yy - 12)
                 ma = ma + 12
                 sum = sum + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) & "  "
                 Dim co As String
                 nn = st.IndexOf("/")
-                Dim ko As String = Left(st, nn)
+                Dim ko As String = Strings.Left(st, nn)
                 st = st.Remove(0, nn + 1) & "                   　  "
                 nn = st.IndexOf("#")
-                Dim kos As String = Left(st, nn)
+                Dim kos As String = Strings.Left(st, nn)
                 st = st.Remove(0, nn) & "                    　 "
                 ma = ma + 2
                 If ko = "0" Then
@@ -790,13 +790,13 @@ Public Class Form52
 
 
             Else
-                g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + ma, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + ma, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     ma = ma + 14
                     sum = sum + 1
 
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         ma = ma + 12
                     Else
                         ma = ma + 28

@@ -136,21 +136,21 @@ Public Class Form55
         For u = 1 To st.Length
             ' Lowercase letters use the italic Times font and advance 15 px, or 22 px for the
             ' wider m and w. Each counts as one half-width unit.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + hx, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + hx, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     hx += 22
                 Else
                     hx += 15
                 End If
                 w += 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 ' ~ draws a small 3 level with the text, as ^ does with 2. Ò and Ó draw the same
                 ' digits 12 px higher.
                 g.DrawString("3", fntt, Brushes.Black, xx + hx + 3, yy)
                 hx += 12
                 w += 1
-            ElseIf Left(st, 1) = "Í" Then '(
+            ElseIf Strings.Left(st, 1) = "Í" Then '(
                 ' The bracket glyph is drawn into the 50 × 100 scratch image and then drawn at 50
                 ' × 200, doubling its height. The scratch image is opaque white, so the whole 50 ×
                 ' 200 area at the draw point is painted over.
@@ -159,32 +159,32 @@ Public Class Form55
                 g.DrawImage(img0, xx + hx + 5, yy - 12, 50, 200)
                 hx += 11
                 w += 1
-            ElseIf Left(st, 1) = "Ì" Then ')
+            ElseIf Strings.Left(st, 1) = "Ì" Then ')
                 g0.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g0.DrawString(")", fnt, Brushes.Black, -4, 0)
                 g.DrawImage(img0, xx + hx + 3, yy - 12, 50, 200)
                 hx += 14 - 5 + 3
                 w += 1
-            ElseIf Left(st, 1) = "Ú" Then '{
+            ElseIf Strings.Left(st, 1) = "Ú" Then '{
                 g0.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g0.DrawString("{", fnt, Brushes.Black, -7, 0)
                 g.DrawImage(img0, xx + hx + 5, yy - 12, 50, 200)
                 hx += 11
                 w += 1
-            ElseIf Left(st, 1) = "Ù" Then '}
+            ElseIf Strings.Left(st, 1) = "Ù" Then '}
                 g0.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g0.DrawString("}", fnt, Brushes.Black, -4, 0)
                 g.DrawImage(img0, xx + hx + 3, yy - 12, 50, 200)
                 hx += 14 - 5 + 3
                 w += 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 ' &text& draws √ followed by text with an overline. Worked example: "&3&" advances
                 ' hx by 1 * 16 + 24 = 40 and w by 2, and the overline covers the last 16 px. After
                 ' Remove(0, ps), the closing & sits at the front and is dropped by the removal at
                 ' the end of the pass.
                 st = st.Remove(0, 1) & "   "
                 ps = st.IndexOf("&")
-                s2 = Left(st, ps)
+                s2 = Strings.Left(st, ps)
                 s3 = ""
                 For sp = 1 To s2.Length + 2
                     s3 = s3 & " "
@@ -196,12 +196,12 @@ Public Class Form55
                 w = w + s2.Length + 1
                 g.DrawLine(pen1b, xx + hx - s2.Length * 16, yy + 1, xx + hx, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 ' @text@ draws text as one block at 16 px per character, with no symbol handling
                 ' inside it.
                 st = st.Remove(0, 1) & "   "
                 ps = st.IndexOf("@")
-                s2 = Left(st, ps)
+                s2 = Strings.Left(st, ps)
                 s3 = ""
                 For sp = 1 To s2.Length + 2
                     s3 = s3 & " "
@@ -210,11 +210,11 @@ Public Class Form55
                 g.DrawString(s2, fnt, Brushes.Black, xx + hx + 3, yy)
                 hx = hx + s2.Length * 16
                 w = w + s2.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 ' ¢text¢ draws text as @ does and adds a 24 × 10 arc.
                 st = st.Remove(0, 1) & "   "
                 ps = st.IndexOf("¢")
-                s2 = Left(st, ps)
+                s2 = Strings.Left(st, ps)
                 s3 = ""
                 For sp = 1 To s2.Length + 2
                     s3 = s3 & " "
@@ -224,34 +224,34 @@ Public Class Form55
                 hx = hx + s2.Length * 16
                 w = w + s2.Length
                 g.DrawArc(pen1b, hx - s2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
-            ElseIf Left(st, 1) = "Æ" Then '±
+            ElseIf Strings.Left(st, 1) = "Æ" Then '±
                 ' ± is built from a + with a - drawn 10 px lower.
                 g.DrawString("+", fnt, Brushes.Black, xx + hx + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + hx + 3, yy + 8)
                 hx += 17
                 w += 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fntt, Brushes.Black, xx + hx + 3, yy)
                 hx += 12
                 w += 1
-            ElseIf Left(st, 1) = "Ò" Then 'up 2
+            ElseIf Strings.Left(st, 1) = "Ò" Then 'up 2
                 g.DrawString("2", fntt, Brushes.Black, xx + hx + 3, yy - 12)
                 hx += 12
                 w += 1
-            ElseIf Left(st, 1) = "Ó" Then 'up 3
+            ElseIf Strings.Left(st, 1) = "Ó" Then 'up 3
                 g.DrawString("3", fntt, Brushes.Black, xx + hx + 3, yy - 12)
                 hx += 12
                 w += 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' #numerator/denominator# is a fraction. A numerator of "0" draws just 0. A
                 ' denominator of "1" draws the numerator inline. So #0/5# and #7/1# take no
                 ' stacked space.
                 st = st.Remove(0, 1) & "  "
                 ps = st.IndexOf("/")
-                s2 = Left(st, ps)
+                s2 = Strings.Left(st, ps)
                 st = st.Remove(0, ps + 1) & "                   　  "
                 ps = st.IndexOf("#")
-                s3 = Left(st, ps)
+                s3 = Strings.Left(st, ps)
                 st = st.Remove(0, ps) & "                    　 "
                 hx += 2
                 If s2 = "0" Then
@@ -392,12 +392,12 @@ Public Class Form55
                 ' Other characters advance by their Shift_JIS width. One byte gives 14 px and one
                 ' unit; two bytes give 28 px and two units. ° takes two units but advances only 12
                 ' px.
-                g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + hx, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + hx, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     hx += 14
                     w += 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         hx += 12
                     Else
                         hx += 28
@@ -442,46 +442,46 @@ Public Class Form55
         ' The pass count and space padding work as in gyou2. Every token branch below must keep st
         ' long enough for the remaining passes.
         For u = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + hx, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + hx, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     hx += 22
                 Else
                     hx += 15
                 End If
                 w += 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fntt, Brushes.Black, xx + hx + 3, yy)
                 hx += 12
                 w += 1
-            ElseIf Left(st, 1) = "Í" Then '(
+            ElseIf Strings.Left(st, 1) = "Í" Then '(
                 g0.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g0.DrawString("(", fnt, Brushes.Black, -7, 0)
                 g3.DrawImage(img0, xx + hx + 5, yy - 12, 50, 200)
                 hx += 11
                 w += 1
-            ElseIf Left(st, 1) = "Ì" Then ')
+            ElseIf Strings.Left(st, 1) = "Ì" Then ')
                 g0.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g0.DrawString(")", fnt, Brushes.Black, -4, 0)
                 g3.DrawImage(img0, xx + hx + 3, yy - 12, 50, 200)
                 hx += 14 - 5 + 3
                 w += 1
-            ElseIf Left(st, 1) = "Ú" Then '{
+            ElseIf Strings.Left(st, 1) = "Ú" Then '{
                 g0.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g0.DrawString("{", fnt, Brushes.Black, -7, 0)
                 g3.DrawImage(img0, xx + hx + 5, yy - 12, 50, 200)
                 hx += 11
                 w += 1
-            ElseIf Left(st, 1) = "Ù" Then '}
+            ElseIf Strings.Left(st, 1) = "Ù" Then '}
                 g0.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g0.DrawString("}", fnt, Brushes.Black, -4, 0)
                 g3.DrawImage(img0, xx + hx + 3, yy - 12, 50, 200)
                 hx += 14 - 5 + 3
                 w += 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 ps = st.IndexOf("&")
-                s2 = Left(st, ps)
+                s2 = Strings.Left(st, ps)
                 s3 = ""
                 For sp = 1 To s2.Length + 2
                     s3 = s3 & " "
@@ -493,10 +493,10 @@ Public Class Form55
                 w = w + s2.Length + 1
                 g3.DrawLine(pen1b, xx + hx - s2.Length * 16, yy + 1, xx + hx, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 ps = st.IndexOf("@")
-                s2 = Left(st, ps)
+                s2 = Strings.Left(st, ps)
                 s3 = ""
                 For sp = 1 To s2.Length + 2
                     s3 = s3 & " "
@@ -505,10 +505,10 @@ Public Class Form55
                 g3.DrawString(s2, fnt, Brushes.Black, xx + hx + 3, yy)
                 hx = hx + s2.Length * 16
                 w = w + s2.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 ps = st.IndexOf("¢")
-                s2 = Left(st, ps)
+                s2 = Strings.Left(st, ps)
                 s3 = ""
                 For sp = 1 To s2.Length + 2
                     s3 = s3 & " "
@@ -518,30 +518,30 @@ Public Class Form55
                 hx = hx + s2.Length * 16
                 w = w + s2.Length
                 g3.DrawArc(pen1b, hx - s2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
-            ElseIf Left(st, 1) = "Æ" Then '±
+            ElseIf Strings.Left(st, 1) = "Æ" Then '±
                 g3.DrawString("+", fnt, Brushes.Black, xx + hx + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + hx + 3, yy + 8)
                 hx += 17
                 w += 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fntt, Brushes.Black, xx + hx + 3, yy)
                 hx += 12
                 w += 1
-            ElseIf Left(st, 1) = "Ò" Then 'up 2
+            ElseIf Strings.Left(st, 1) = "Ò" Then 'up 2
                 g3.DrawString("2", fntt, Brushes.Black, xx + hx + 3, yy - 12)
                 hx += 12
                 w += 1
-            ElseIf Left(st, 1) = "Ó" Then 'up 3
+            ElseIf Strings.Left(st, 1) = "Ó" Then 'up 3
                 g3.DrawString("3", fntt, Brushes.Black, xx + hx + 3, yy - 12)
                 hx += 12
                 w += 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) & "  "
                 ps = st.IndexOf("/")
-                s2 = Left(st, ps)
+                s2 = Strings.Left(st, ps)
                 st = st.Remove(0, ps + 1) & "                   　  "
                 ps = st.IndexOf("#")
-                s3 = Left(st, ps)
+                s3 = Strings.Left(st, ps)
                 st = st.Remove(0, ps) & "                    　 "
                 hx += 2
                 If s2 = "0" Then
@@ -662,12 +662,12 @@ Public Class Form55
 
 
             Else
-                g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + hx, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + hx, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     hx += 14
                     w += 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         hx += 12
                     Else
                         hx += 28

@@ -101,11 +101,12 @@ Public Module Markup
         Return If(b = 0, a, Gcd(b, a Mod b))
     End Function
 
-    ' Returns "" when the answer is in the answer form, else the reason.
-    Public Function FormError(answer As String) As String
+    ' Returns "" when the answer is in the answer form, else the reason. Unordered, the terms may
+    ' stand in any order, but like ones must still be combined.
+    Public Function FormError(answer As String, Optional ordered As Boolean = True) As String
         If answer = "0" Then Return ""
         Dim tok As New Regex("\G([+-]?)(?:(\d+)(?![\d&])|([1-9]\d*)?&(\d+)&|#([1-9]\d*)?√(\d+)/(\d+)#|#(\d+)/(\d+)#)")
-        Dim pos = 0, n = 0, last = 1
+        Dim pos = 0, n = 0, last = 1, radicands As New HashSet(Of Integer)
         Do While pos < answer.Length
             Dim m = tok.Match(answer, pos)
             If Not m.Success Then Return "bad token at " & pos
@@ -114,7 +115,8 @@ Public Module Markup
             If n > 0 And sign = "" Then Return "term without sign"
             Dim rad = 0
             If m.Groups(2).Success Then
-                If n > 0 Then Return "integer not first"
+                If n > 0 And ordered Then Return "integer not first"
+                rad = 1
                 If Integer.Parse(m.Groups(2).Value) = 0 OrElse m.Groups(2).Value.StartsWith("0") Then Return "zero or padded integer"
             ElseIf m.Groups(4).Success Then
                 If m.Groups(3).Value = "1" Then Return "coefficient 1 written"
@@ -127,13 +129,13 @@ Public Module Markup
                 If d < 2 Or Gcd(k, d) <> 1 Then Return "fraction not reduced"
             Else
                 Dim a = Integer.Parse(m.Groups(8).Value), b = Integer.Parse(m.Groups(9).Value)
-                If n > 0 Or b < 2 Or a = 0 Or Gcd(a, b) <> 1 Then Return "fraction not reduced"
+                If b < 2 Or a = 0 Or Gcd(a, b) <> 1 Then Return "fraction not reduced"
+                rad = 1
             End If
-            If rad > 0 Then
-                If Not SquareFree(rad) Then Return "radicand " & rad & " not square-free"
-                If rad <= last Then Return "radicands not combined or not in order"
-                last = rad
-            End If
+            If rad > 1 And Not SquareFree(rad) Then Return "radicand " & rad & " not square-free"
+            If Not radicands.Add(rad) Then Return "like terms not combined"
+            If ordered And rad < last Then Return "terms not in order"
+            last = rad
             pos += m.Length
             n += 1
         Loop

@@ -35,37 +35,38 @@ Module Program
     End Function
 
     ' "" when the answer equals the problem in value and is in the answer form, else the fault.
-    Function AnswerFault(dai As String, kota As String) As String
+    Function AnswerFault(dai As String, kota As String, Optional ordered As Boolean = True) As String
         Try
             Dim a = Markup.Eval(dai), b = Markup.Eval(kota)
             If Math.Abs(a - b) > 0.000001 * Math.Max(1, Math.Abs(a)) Then Return dai & " = " & a & ", but " & kota & " = " & b
         Catch ex As FormatException
             Return ex.Message
         End Try
-        Dim fault = Markup.FormError(kota)
+        Dim fault = Markup.FormError(kota, ordered)
         If fault = "" And kota.IndexOfAny("ßáÞÝ".ToCharArray()) >= 0 Then fault = "root markup in the answer"
         Return If(fault = "", "", kota & ": " & fault)
     End Function
 
     ' Each type X1…X7 of the generator gives 30 different problems, each answer right and in form.
-    Sub Generators(gen As Object, digit As Integer, letter As String)
+    ' Set E writes the terms of E1's answers in the problem's order: not checked there.
+    Sub Generators(gen As Object, digit As Integer, letter As String, Optional ordered As Boolean = True)
         For n = 1 To 7
             Dim seen As New HashSet(Of String), fault = ""
-            For i = 1 To 600
+            For i = 1 To 3000
                 CallByName(gen, "squroot" & digit & n, CallType.Method)
                 seen.Add(gen.dai)
-                If fault = "" Then fault = AnswerFault(gen.dai, gen.kota)
+                If fault = "" Then fault = AnswerFault(gen.dai, gen.kota, ordered)
             Next
             Check(letter & n & " gives 30 different problems, answers equal and in answer form", seen.Count >= 30 And fault = "", seen.Count & " different; " & fault)
         Next
     End Sub
 
     ' 計算X1, 答え and 印刷実行 of a generator: the sheets open drawn with the generator's problems.
-    Sub PrintRun(gen As Form, sheetName As String, answersName As String)
+    Sub PrintRun(gen As Form, sheetName As String, answersName As String, Optional ordered As Boolean = True)
         gen.Show()
         Click(gen, "Button1")
         Dim g As Object = gen
-        Check(gen.Name & " 計算1 makes 30 problems", Enumerable.Range(1, 30).All(Function(i) AnswerFault(g.mondai(i), g.monkotas(i)) = "") And Drawn(Picture(gen)))
+        Check(gen.Name & " 計算1 makes 30 problems", Enumerable.Range(1, 30).All(Function(i) AnswerFault(g.mondai(i), g.monkotas(i), ordered) = "") And Drawn(Picture(gen)))
         Click(gen, "Button7")
         Check(gen.Name & " 答え draws the answers", Drawn(Picture(gen, "PictureBox3")))
         Click(gen, "Button8")
@@ -74,7 +75,7 @@ Module Program
     End Sub
 
     ' The selection window with codes in its 30 slots makes its problem and answer sheets.
-    Sub Selection(sel As Form, sheetName As String, answersName As String, codes As String())
+    Sub Selection(sel As Form, sheetName As String, answersName As String, codes As String(), Optional ordered As Boolean = True)
         sel.Show()
         For i = 1 To 30
             SetText(sel, "ComboBox" & i, codes((i - 1) Mod codes.Length))
@@ -82,7 +83,7 @@ Module Program
         Click(sel, "Button1")
         Dim s As Object = sel, fault = ""
         For i = 1 To 30
-            If fault = "" Then fault = AnswerFault(s.mondai(i), s.monkotas(i))
+            If fault = "" Then fault = AnswerFault(s.mondai(i), s.monkotas(i), ordered)
         Next
         Dim sheet = Application.OpenForms(sheetName), answers = Application.OpenForms(answersName)
         Check(sel.Name & " makes " & sheetName & " and " & answersName & " from " & String.Join(" ", codes), fault = "" AndAlso sheet IsNot Nothing AndAlso answers IsNot Nothing AndAlso Drawn(Picture(sheet)) And Drawn(Picture(answers)), fault)
@@ -117,7 +118,7 @@ Module Program
         ' The forms keep code lists under .\dataSR11\ (and the like) of the working folder.
         Dim work = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "work")
         If IO.Directory.Exists(work) Then IO.Directory.Delete(work, True)
-        For Each d In {"dataSR11", "dataSR22", "dataSR33", "dataSR44"}
+        For Each d In {"dataSR11", "dataSR22", "dataSR33", "dataSR44", "dataSR55"}
             IO.Directory.CreateDirectory(IO.Path.Combine(work, d))
         Next
         Environment.CurrentDirectory = work
@@ -149,6 +150,13 @@ Module Program
         Selection(F.Form45, "Form46", "Form47", {"D1", "A2", "D2", "B3", "D3", "C4", "D4", "D5", "D6", "D7"})
         SaveLoad(F.Form45, {"D3", "C7", "A1"})
         ExampleTile(F.Form44, "Form41")
+
+        ' Set E
+        Generators(F.Form51, 5, "E", False)
+        PrintRun(F.Form51, "Form52", "Form53", False)
+        Selection(F.Form55, "Form56", "Form57", {"E1", "D1", "E2", "C2", "E3", "B3", "E4", "A4", "E5", "E6", "E7"}, False)
+        SaveLoad(F.Form55, {"E3", "D7", "A1"})
+        ExampleTile(F.Form54, "Form51")
 
         Console.WriteLine(passed & " passed, " & failed & " failed")
         Return If(failed = 0, 0, 1)
