@@ -15,7 +15,7 @@ Public Class Form66
     Dim fnt As New Font("ＭＳ 明朝", 20) : Dim fntb As New Font("ＭＳ 明朝", 20, FontStyle.Bold)
     Dim fntn As New Font("ＭＳ 明朝", 20, FontStyle.Italic) : Dim fnti As New Font("ＭＳ 明朝", 20, FontStyle.Italic)
     Dim fntc As New Font("Times New Roman", 26) : Dim fntcc As New Font("Times New Roman", 22, FontStyle.Italic)
-    Dim fntccb As New Font("Times New Roman", 22, FontStyle.Bold + FontStyle.Italic)
+    Dim fntccb As New Font("Times New Roman", 22, FontStyle.Bold Or FontStyle.Italic)
     Dim fntg As New Font("ＭＳ 明朝", 16) : Dim fntgi As New Font("ＭＳ 明朝", 16, FontStyle.Italic)
     Dim fntge As New Font("Times New Roman", 16, FontStyle.Italic) : Dim fnt1 As New Font("ＭＳ Ｐゴシック", 20)
     Dim fntt As New Font("ＭＳ Ｐゴシック", 12) : Dim fnttb As New Font("ＭＳ Ｐゴシック", 12, FontStyle.Bold)
@@ -142,17 +142,17 @@ Public Class Form66
         For i As Integer = 1 To st.Length
             ' "Þ" and "Ý" are not drawn and take no width. They only switch rr, which moves
             ' denominator characters 4 px.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 rr = True
             Else
-                If Left(st, 1) = "Ý" Then
+                If Strings.Left(st, 1) = "Ý" Then
                     rr = False  '条件式の格納
                 Else
                     ' A letter from a to z is drawn italic in fonttype3, 4 px higher than other
                     ' characters. m and w get 22 px, the others 15.
-                    If Left(st, 1) >= "a" And Left(st, i) < "{" Then
-                        g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + W, yy - 6 + 2)
-                        If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then
+                        g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + W, yy - 6 + 2)
+                        If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             W += 22
                         Else
                             W += 15
@@ -160,18 +160,18 @@ Public Class Form66
 
                         Lsu += 1
                     Else
-                        If Left(st, 1) = "~" Then
+                        If Strings.Left(st, 1) = "~" Then
                             g.DrawString("3", fonttype2, Brushes.Black, xx + W + 3, yy)
                             W += 12
                             Lsu += 1
                         Else
-                            If Left(st, 1) = "¡" Then
+                            If Strings.Left(st, 1) = "¡" Then
                                 g.DrawString("4", fonttype2, Brushes.Black, xx + W + 3, yy)
                                 W += 12
                                 Lsu += 1
 
                             Else
-                                If Left(st, 1) = "Í" Then
+                                If Strings.Left(st, 1) = "Í" Then
                                     ' img5 is reused by every bracket, so it is cleared to white
                                     ' first. The glyph is drawn 7 px left to trim its side
                                     ' bearing. The 50×100 image is drawn into 50×200, doubling the
@@ -183,7 +183,7 @@ Public Class Form66
                                     W += 11
                                     Lsu += 1
                                 Else
-                                    If Left(st, 1) = "Ì" Then
+                                    If Strings.Left(st, 1) = "Ì" Then
                                         g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                         g5.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                                         g.DrawImage(img5, xx + W + 3, yy - 12, 50, 200)
@@ -192,21 +192,21 @@ Public Class Form66
                                         W += 14 - 5 + 3
                                         Lsu += 1
                                     Else
-                                        If Left(st, 1) = "Ú" Then
+                                        If Strings.Left(st, 1) = "Ú" Then
                                             g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                             g5.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                                             g.DrawImage(img5, xx + W + 5, yy - 12, 50, 200)
                                             W += 11
                                             Lsu += 1
                                         Else
-                                            If Left(st, 1) = "Ù" Then
+                                            If Strings.Left(st, 1) = "Ù" Then
                                                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                 g5.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                                                 g.DrawImage(img5, xx + W + 3, yy - 12, 50, 200)
                                                 W += 14 - 5 + 3
                                                 Lsu += 1
                                             Else
-                                                If Left(st, 1) = "&" Then
+                                                If Strings.Left(st, 1) = "&" Then
                                                     ' The closing "&" is required. Without it IndexOf
                                                     ' returns -1 and Left throws. Example: "&12&xy"
                                                     ' becomes "12&xy   " with ss = "12", and st keeps
@@ -214,7 +214,7 @@ Public Class Form66
                                                     ' the loop.
                                                     st = st.Remove(0, 1) + "   "
                                                     LL = st.IndexOf("&")
-                                                    ss = Left(st, LL)
+                                                    ss = Strings.Left(st, LL)
                                                     Dim no As String = "" : Dim nn As Integer
                                                     For nn = 1 To ss.Length + 2
                                                         no = no + " "
@@ -241,10 +241,10 @@ Public Class Form66
                                                     ' per character. Letters inside stay in fonttype1,
                                                     ' not italic, and marker characters inside are not
                                                     ' interpreted.
-                                                    If Left(st, 1) = "@" Then
+                                                    If Strings.Left(st, 1) = "@" Then
                                                         st = st.Remove(0, 1) + "   "
                                                         LL = st.IndexOf("@")
-                                                        ss = Left(st, LL)
+                                                        ss = Strings.Left(st, LL)
                                                         Dim no As String = "" : Dim nn As Integer
                                                         For nn = 1 To ss.Length + 2
                                                             no = no + " "
@@ -255,10 +255,10 @@ Public Class Form66
                                                         Lsu += ss.Length
 
                                                     Else
-                                                        If Left(st, 1) = "¢" Then
+                                                        If Strings.Left(st, 1) = "¢" Then
                                                             st = st.Remove(0, 1) + "   "
                                                             LL = st.IndexOf("¢")
-                                                            ss = Left(st, LL)
+                                                            ss = Strings.Left(st, LL)
                                                             Dim no As String = "" : Dim nn As Integer
                                                             For nn = 1 To ss.Length + 2
                                                                 no = no + " "
@@ -273,7 +273,7 @@ Public Class Form66
                                                         Else
                                                             ' Stacks "+" 10 px above "-" to form a plus-minus
                                                             ' sign 17 px wide.
-                                                            If Left(st, 1) = "Æ" Then '±
+                                                            If Strings.Left(st, 1) = "Æ" Then '±
                                                                 g.DrawString("+", fonttype1, Brushes.Black, xx + W + 3, yy - 2)
                                                                 g.DrawString("-", fonttype1, Brushes.Black, xx + W + 3, yy + 8)
                                                                 W += 17
@@ -283,17 +283,17 @@ Public Class Form66
                                                                 ' fonttype2 is the small 12 pt face, so a 2 drawn at
                                                                 ' the base row reads as an exponent. "Ò" and "Ó"
                                                                 ' below raise the digit 12 px, to the numerator row.
-                                                                If Left(st, 1) = "^" Then '２乗
+                                                                If Strings.Left(st, 1) = "^" Then '２乗
                                                                     g.DrawString("2", fonttype2, Brushes.Black, xx + W + 3, yy)
                                                                     W += 12
                                                                     Lsu += 1
                                                                 Else
-                                                                    If Left(st, 1) = "Ò" Then '２乗
+                                                                    If Strings.Left(st, 1) = "Ò" Then '２乗
                                                                         g.DrawString("2", fonttype2, Brushes.Black, xx + W + 3, yy - 12)
                                                                         W += 12
                                                                         Lsu += 1
                                                                     Else
-                                                                        If Left(st, 1) = "Ó" Then
+                                                                        If Strings.Left(st, 1) = "Ó" Then
                                                                             g.DrawString("3", fonttype2, Brushes.Black, xx + W + 3, yy - 12)
                                                                             W += 12
                                                                             Lsu += 1
@@ -301,7 +301,7 @@ Public Class Form66
                                                                             ' "¶" stretches a root sign 1.8 times in height (100
                                                                             ' px source into 180 px), so it spans both rows of a
                                                                             ' fraction. sansu records where its overline starts.
-                                                                            If Left(st, 1) = "¶" Then
+                                                                            If Strings.Left(st, 1) = "¶" Then
                                                                                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                                                 g5.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                                                                                 g.DrawImage(img5, xx + W + 5, yy - 12, 50, 180)
@@ -314,15 +314,15 @@ Public Class Form66
                                                                                 ' "#num/den#" draws a fraction. A missing "/" or
                                                                                 ' closing "#" makes IndexOf return -1, and Left then
                                                                                 ' throws.
-                                                                                If Left(st, 1) = "#" Then
+                                                                                If Strings.Left(st, 1) = "#" Then
                                                                                     st = st.Remove(0, 1) + "  "
                                                                                     ' LL + 1 also drops the "/". The closing "#" is left
                                                                                     ' for the Remove at the end of the loop. Both cuts
                                                                                     ' append long padding runs that include a full-width
                                                                                     ' space.
-                                                                                    LL = st.IndexOf("/") : ss = Left(st, LL)
+                                                                                    LL = st.IndexOf("/") : ss = Strings.Left(st, LL)
                                                                                     st = st.Remove(0, LL + 1) + "                   　  "
-                                                                                    LL = st.IndexOf("#") : ss2 = Left(st, LL)
+                                                                                    LL = st.IndexOf("#") : ss2 = Strings.Left(st, LL)
                                                                                     st = st.Remove(0, LL) + "                    　 "
                                                                                     W += 2
                                                                                     ' A numerator of exactly "0" is drawn as a plain 0
@@ -574,12 +574,12 @@ Public Class Form66
                                                                                     ' cell. Two bytes means full-width: 28 px and two
                                                                                     ' cells. "°" is the exception: two cells but only 12
                                                                                     ' px.
-                                                                                    g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + W, yy)
-                                                                                    If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                                                    g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + W, yy)
+                                                                                    If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                                                         W += 14
                                                                                         Lsu += 1
                                                                                     Else
-                                                                                        If Left(st, 1) = "°" Then
+                                                                                        If Strings.Left(st, 1) = "°" Then
                                                                                             W += 12
                                                                                         Else
                                                                                             W += 28
@@ -658,9 +658,9 @@ Public Class Form66
         W = 0 : Lsu = 0
         Dim jx As Integer : Dim ks2 As Integer
         For i As Integer = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + W, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + W, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     W += 22
                 Else
                     W += 15
@@ -668,38 +668,38 @@ Public Class Form66
 
                 Lsu += 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     g3.DrawString("3", fonttype2, Brushes.Black, xx + W + 3, yy)
                     W += 12
                     Lsu += 1
                 Else
-                    If Left(st, 1) = "¡" Then
+                    If Strings.Left(st, 1) = "¡" Then
                         g3.DrawString("4", fonttype2, Brushes.Black, xx + W + 3, yy)
                         W += 12
                         Lsu += 1
                     Else
-                        If Left(st, 1) = "Í" Then
+                        If Strings.Left(st, 1) = "Í" Then
                             g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                             g5.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                             g3.DrawImage(img5, xx + W + 5, yy - 12, 50, 200)
                             W += 11
                             Lsu += 1
                         Else
-                            If Left(st, 1) = "Ì" Then
+                            If Strings.Left(st, 1) = "Ì" Then
                                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                 g5.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                                 g3.DrawImage(img5, xx + W + 3, yy - 12, 50, 200)
                                 W += 14 - 5 + 3
                                 Lsu += 1
                             Else
-                                If Left(st, 1) = "Ú" Then
+                                If Strings.Left(st, 1) = "Ú" Then
                                     g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                     g5.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                                     g3.DrawImage(img5, xx + W + 5, yy - 12, 50, 200)
                                     W += 11
                                     Lsu += 1
                                 Else
-                                    If Left(st, 1) = "Ù" Then
+                                    If Strings.Left(st, 1) = "Ù" Then
                                         g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                         g5.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                                         g3.DrawImage(img5, xx + W + 3, yy - 12, 50, 200)
@@ -708,10 +708,10 @@ Public Class Form66
                                     Else
                                         ' Same "&...&" root token and padding as in gyou2. The
                                         ' closing "&" is required.
-                                        If Left(st, 1) = "&" Then
+                                        If Strings.Left(st, 1) = "&" Then
                                             st = st.Remove(0, 1) + "   "
                                             LL = st.IndexOf("&")
-                                            zedoka = Left(st, LL)
+                                            zedoka = Strings.Left(st, LL)
                                             Dim no As String = "" : Dim nn As Integer
                                             For nn = 1 To zedoka.Length + 2
                                                 no = no + " "
@@ -724,10 +724,10 @@ Public Class Form66
                                             g3.DrawLine(pen1b, xx + W - (zedoka.Length * 16), yy + 1, xx + W, yy + 1)
 
                                         Else
-                                            If Left(st, 1) = "@" Then
+                                            If Strings.Left(st, 1) = "@" Then
                                                 st = st.Remove(0, 1) + "   "
                                                 LL = st.IndexOf("@")
-                                                zedoka = Left(st, LL)
+                                                zedoka = Strings.Left(st, LL)
                                                 Dim no As String = "" : Dim nn As Integer
                                                 For nn = 1 To zedoka.Length + 2
                                                     no = no + " "
@@ -738,10 +738,10 @@ Public Class Form66
                                                 Lsu += zedoka.Length
 
                                             Else
-                                                If Left(st, 1) = "¢" Then
+                                                If Strings.Left(st, 1) = "¢" Then
                                                     st = st.Remove(0, 1) + "   "
                                                     LL = st.IndexOf("¢")
-                                                    zedoka = Left(st, LL)
+                                                    zedoka = Strings.Left(st, LL)
                                                     Dim no As String = "" : Dim nn As Integer
                                                     For nn = 1 To zedoka.Length + 2
                                                         no = no + " "
@@ -752,34 +752,34 @@ Public Class Form66
                                                     Lsu += zedoka.Length
                                                     g3.DrawArc(pen1b, W - (zedoka.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
                                                 Else
-                                                    If Left(st, 1) = "Æ" Then '±
+                                                    If Strings.Left(st, 1) = "Æ" Then '±
                                                         g3.DrawString("+", fonttype1, Brushes.Black, xx + W + 3, yy - 2)
                                                         g3.DrawString("-", fonttype1, Brushes.Black, xx + W + 3, yy + 8)
                                                         W += 17
                                                         Lsu += 1
                                                     Else
-                                                        If Left(st, 1) = "^" Then '２乗
+                                                        If Strings.Left(st, 1) = "^" Then '２乗
                                                             g3.DrawString("2", fonttype2, Brushes.Black, xx + W + 3, yy)
                                                             W += 12
                                                             Lsu += 1
                                                         Else
-                                                            If Left(st, 1) = "Ò" Then '２乗
+                                                            If Strings.Left(st, 1) = "Ò" Then '２乗
                                                                 g3.DrawString("2", fonttype2, Brushes.Black, xx + W + 3, yy - 12)
                                                                 W += 12
                                                                 Lsu += 1
                                                             Else
-                                                                If Left(st, 1) = "Ó" Then
+                                                                If Strings.Left(st, 1) = "Ó" Then
                                                                     g3.DrawString("3", fonttype2, Brushes.Black, xx + W + 3, yy - 12)
                                                                     W += 12
                                                                     Lsu += 1
                                                                 Else
                                                                     ' Same "#num/den#" format, special cases for "0" and
                                                                     ' "1", and padding as in gyou2.
-                                                                    If Left(st, 1) = "#" Then
+                                                                    If Strings.Left(st, 1) = "#" Then
                                                                         st = st.Remove(0, 1) + "  "
-                                                                        LL = st.IndexOf("/") : ss = Left(st, LL)
+                                                                        LL = st.IndexOf("/") : ss = Strings.Left(st, LL)
                                                                         st = st.Remove(0, LL + 1) + "                   　  "
-                                                                        LL = st.IndexOf("#") : ss2 = Left(st, LL)
+                                                                        LL = st.IndexOf("#") : ss2 = Strings.Left(st, LL)
                                                                         st = st.Remove(0, LL) + "                    　 "
                                                                         W += 2
                                                                         If ss = "0" Then
@@ -897,12 +897,12 @@ Public Class Form66
                                                                             End If
                                                                         End If
                                                                     Else
-                                                                        g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + W, yy)
-                                                                        If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                                        g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + W, yy)
+                                                                        If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                                             W += 14
                                                                             Lsu += 1
                                                                         Else
-                                                                            If Left(st, 1) = "°" Then
+                                                                            If Strings.Left(st, 1) = "°" Then
                                                                                 W += 12
                                                                             Else
                                                                                 W += 28

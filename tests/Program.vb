@@ -98,6 +98,20 @@ Module Program
         Check(ex.Name & "'s tile 8 opens " & genName & " on type 7", gen IsNot Nothing AndAlso gen.monnum = 7 AndAlso Drawn(Picture(gen)))
     End Sub
 
+    ' The start makes Form1 the main form; its buttons open every generator and example window.
+    Sub Start()
+        Dim app = Global.平方根計算.My.MyProject.Application, flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim base = GetType(ApplicationServices.WindowsFormsApplicationBase)
+        base.GetMethod("OnCreateMainForm", flags).Invoke(app, Nothing)
+        Dim main As Form = base.GetProperty("MainForm", flags).GetValue(app)
+        Check("the start makes Form1 the main form", main Is F.Form1)
+        main.Show()
+        For n = 1 To 7
+            Click(main, "Button" & n)
+        Next
+        Check("Form1 opens Form11…Form61 and Form14…Form64", Enumerable.Range(1, 6).All(Function(n) Application.OpenForms("Form" & n & "1") IsNot Nothing And Application.OpenForms("Form" & n & "4") IsNot Nothing))
+    End Sub
+
     ' A code list saved by the selection window loads back into its slots.
     Sub SaveLoad(sel As Form, codes As String())
         sel.Show()
@@ -118,10 +132,12 @@ Module Program
         ' The forms keep code lists under .\dataSR11\ (and the like) of the working folder.
         Dim work = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "work")
         If IO.Directory.Exists(work) Then IO.Directory.Delete(work, True)
-        For Each d In {"dataSR11", "dataSR22", "dataSR33", "dataSR44", "dataSR55"}
+        For Each d In {"dataSR11", "dataSR22", "dataSR33", "dataSR44", "dataSR55", "dataSR66"}
             IO.Directory.CreateDirectory(IO.Path.Combine(work, d))
         Next
         Environment.CurrentDirectory = work
+
+        Start()
 
         ' Set A
         Generators(F.Form11, 1, "A")
@@ -157,6 +173,13 @@ Module Program
         Selection(F.Form55, "Form56", "Form57", {"E1", "D1", "E2", "C2", "E3", "B3", "E4", "A4", "E5", "E6", "E7"}, False)
         SaveLoad(F.Form55, {"E3", "D7", "A1"})
         ExampleTile(F.Form54, "Form51")
+
+        ' Set F
+        Generators(F.Form61, 6, "F")
+        PrintRun(F.Form61, "Form62", "Form63")
+        Selection(F.Form65, "Form66", "Form67", {"F1", "A1", "F2", "B2", "F3", "C3", "F4", "D4", "F5", "E5", "F6", "F7"})
+        SaveLoad(F.Form65, {"F3", "E7", "A1"})
+        ExampleTile(F.Form64, "Form61")
 
         Console.WriteLine(passed & " passed, " & failed & " failed")
         Return If(failed = 0, 0, 1)
