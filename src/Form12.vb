@@ -202,7 +202,7 @@ Public Class Form12
                 g.DrawString(st2, fonttype1, Brushes.Black, xx + len1 + 3, yy)
                 len1 = len1 + st2.Length * 16
                 syou = syou + st2.Length
-                g.DrawArc(pen1b, len1 - st2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + len1 - st2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then '±
                 g.DrawString("+", fonttype1, Brushes.Black, xx + len1 + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + len1 + 3, yy + 8)
@@ -226,7 +226,7 @@ Public Class Form12
                 ' The root glyph is stretched to 50x180, and its position is kept in ccc for the
                 ' overline drawn after a following fraction.
                 g.DrawImage(img33, xx + len1 + 5, yy - 12, 50, 180) 'ルート記号を下線なしに変更
-                g.FillRectangle(Brushes.White, xx + len1 + 17, yy - 12, xx + len1 + 25, yy)
+                g.FillRectangle(Brushes.White, xx + len1 + 17, yy - 12, 8, 12)
                 len1 = len1 + 13
                 syou = syou + 1
                 tate = True
@@ -304,9 +304,8 @@ Public Class Form12
                                 End If
                             End If
                         Next
-                        ' The overline is drawn only when "√" is not the first character of the
-                        ' numerator.
-                        If 0 < bunsi.IndexOf("√") Then
+                        ' The overline is drawn only when the numerator holds a "√".
+                        If 0 <= bunsi.IndexOf("√") Then
                             g.DrawLine(pen1b, t + plas, yy - 11, t + plas + 15 * d - 7, yy - 11)
                         End If
                         For k = 0 To bunbo.Length - 1
@@ -468,6 +467,8 @@ Public Class Form12
             ' multi-character branch pads st.
             st = st.Remove(0, 1)
         Next
+        g33.Dispose()
+        img33.Dispose()
     End Sub
     ''' <summary>
     ''' This uses the same markup and wrapping as gyou2 but draws onto g3. It has no
@@ -576,7 +577,7 @@ Public Class Form12
                 g3.DrawString(st2, fonttype1, Brushes.Black, xx + len1 + 3, yy)
                 len1 = len1 + st2.Length * 16
                 syou = syou + st2.Length
-                g3.DrawArc(pen1b, len1 - st2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + len1 - st2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then '±
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + len1 + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + len1 + 3, yy + 8)
@@ -622,7 +623,7 @@ Public Class Form12
                         flg = 0
                         For k = 0 To bunsi.Length - 1
                             If bunsi.Substring(k, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, m1, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, m1 + plas, yy - 12)
                                 m3 = m1 + 15 + 5
                                 m1 = m1 + 15 + 2
                                 m2 = 6
@@ -748,6 +749,8 @@ Public Class Form12
             End If
             st = st.Remove(0, 1)
         Next
+        g33.Dispose()
+        img33.Dispose()
     End Sub
 
     ''' <summary>
