@@ -216,7 +216,7 @@ Public Class Form15
                 g.DrawString(h1, fnt, Brushes.Black, xx + su1 + 3, yy)
                 su1 = su1 + h1.Length * 16
                 su2 = su2 + h1.Length
-                g.DrawArc(pen1b, su1 - h1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + su1 - h1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then  '±符号の場合
                 g.DrawString("+", fnt, Brushes.Black, xx + su1 + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + su1 + 3, yy + 8)
@@ -418,6 +418,8 @@ Public Class Form15
             End If
             st = st.Remove(0, 1)
         Next
+        offg.Dispose()
+        offimg.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout rules as gyou2, but drawing on g3, the 300×600 img3. Text past 300 px is clipped
@@ -518,7 +520,7 @@ Public Class Form15
                 g3.DrawString(h1, fnt, Brushes.Black, xx + su1 + 3, yy)
                 su1 = su1 + h1.Length * 16
                 su2 = su2 + h1.Length
-                g3.DrawArc(pen1b, su1 - h1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + su1 - h1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then  '±符号の場合
                 g3.DrawString("+", fnt, Brushes.Black, xx + su1 + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + su1 + 3, yy + 8)
@@ -681,6 +683,8 @@ Public Class Form15
             End If
             st = st.Remove(0, 1)
         Next
+        offg.Dispose()
+        offimg.Dispose()
     End Sub
     ''' <summary>
     ''' Generates the 30 problems. Slot k uses the code in ComboBoxk, and its answer goes to
@@ -767,13 +771,13 @@ Public Class Form15
                         kensakuCode = ComboBox30.Text : mon = kensaku(kensakuCode) : idd1 = mon(0) : idd2 = mon(1)
                 End Select
                 ' A new problem is generated again until its text differs from every stored one.
-                ' Slots not yet filled still hold the empty string from the reset above. So each
-                ' code must be one kensaku handles, because an unmatched code returns an empty
-                ' problem and the loop repeats without end. Only the problem text is compared, not
+                ' Slots not yet filled still hold the empty string from the reset above, so an
+                ' empty problem, from a blank or unmatched code, is never treated as a
+                ' duplicate. Only the problem text is compared, not
                 ' the answer. A code must be able to give at least as many distinct problems as
                 ' the slots that use it.
                 For kk As Integer = 1 To monn - 1  '同じ問題があればループ
-                    If idd1 = mondai(kk) Then
+                    If idd1 <> "" And idd1 = mondai(kk) Then
                         ff = True
                     End If
                 Next
