@@ -257,7 +257,7 @@ Public Class Form17
                 g.DrawString(st1, fonttype1, Brushes.Black, xx + x + 3, yy)
                 x = x + st1.Length * 16
                 j = j + st1.Length
-                g.DrawArc(pen1b, x - st1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + x - st1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' ± is drawn as a plus with a minus 10 pixels below it.
                 g.DrawString("+", fonttype1, Brushes.Black, xx + x + 3, yy - 2)
@@ -284,7 +284,7 @@ Public Class Form17
                 gg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gg.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(imgg, xx + x + 5, yy - 12, 50, 180)
-                g.FillRectangle(Brushes.White, xx + x + 17, yy - 12, xx + x + 25, yy)
+                g.FillRectangle(Brushes.White, xx + x + 17, yy - 12, 8, 12)
                 x = x + 13
                 j = j + 1
                 goodflg = True
@@ -527,7 +527,8 @@ Public Class Form17
 
         Next
 
-
+        gg.Dispose()
+        imgg.Dispose()
 
     End Sub
     ''' <summary>
@@ -632,7 +633,7 @@ Public Class Form17
                 g3.DrawString(st1, fonttype1, Brushes.Black, xx + x + 3, yy)
                 x = x + st1.Length * 16
                 j = j + st1.Length
-                g3.DrawArc(pen1b, x - st1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + x - st1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + x + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + x + 3, yy + 8)
@@ -679,7 +680,7 @@ Public Class Form17
                         jj = 0
                         For ii = 0 To st1.Length - 1
                             If st1.Substring(ii, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, y, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, y + kl, yy - 12)
                                 zz = y + 15 + 5
                                 y = y + 15 + 2
                                 k = 6
@@ -868,6 +869,7 @@ Public Class Form17
         ' Two columns of 15: problems 1–15 on the left and 16–30 at x 686, rows 121 pixels apart,
         ' each answer 50 pixels below its problem. Example: problem 16 goes at y 121*1-40 = 81,
         ' level with problem 1.
+        If monnum <> 10 Then
         For i = 1 To 30
             ' Single-digit numbers start 14 pixels further right, one half-width character, so
             ' their closing bracket lines up with "(10)" to "(15)".
@@ -882,8 +884,9 @@ Public Class Form17
                 gyou2(686, 121 * (i - 15) - 40 + 50, "    =" & monkotas(i), 35)
             End If
         Next
-        ' When monnum is 10, each problem and its answer are drawn on one line, over what the loop
-        ' above already drew.
+        End If
+        ' When monnum is 10, each problem and its answer are drawn on one line instead of the
+        ' two-line layout above.
         If monnum = 10 Then
             For i = 1 To 30
                 If i <= 9 Then
