@@ -270,7 +270,7 @@ Public Class Form22
                 g.DrawString(a1, fonttype1, Brushes.Black, xx + ix + 3, yy)
                 ix = ix + a1.Length * 16
                 jj = jj + a1.Length
-                g.DrawArc(pen1b, ix - (a1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + ix - (a1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g.DrawString("+", fonttype1, Brushes.Black, xx + ix + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + ix + 3, yy + 8)
@@ -292,7 +292,7 @@ Public Class Form22
                 pic2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 pic2.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(pic, xx + ix + 5, yy - 12, 50, 180)
-                g.FillRectangle(Brushes.White, xx + ix + 17, yy - 12, xx + ix + 25, yy)
+                g.FillRectangle(Brushes.White, xx + ix + 17, yy - 12, 8, 12)
                 ix = ix + 13
                 jj = jj + 1
                 ruj = True
@@ -519,6 +519,8 @@ Public Class Form22
             End If
             st = st.Remove(0, 1)
         Next
+        pic2.Dispose()
+        pic.Dispose()
     End Sub
 
 
@@ -539,6 +541,7 @@ Public Class Form22
         Dim x1 As Integer
         Dim x2 As Integer
         Dim x3 As Integer
+        Dim x4 As Integer
         Dim x5 As Integer
         Dim pic As New Bitmap(50, 100)
         Dim pic2 As Graphics = Graphics.FromImage(pic)
@@ -553,7 +556,7 @@ Public Class Form22
         jj = 0
         bai = st.Length
         For j As Integer = 1 To bai
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, j) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ix, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ix = ix + 22
@@ -631,7 +634,7 @@ Public Class Form22
                 g3.DrawString(a1, fonttype1, Brushes.Black, xx + ix + 3, yy)
                 ix = ix + a1.Length * 16
                 jj = jj + a1.Length
-                g3.DrawArc(pen1b, ix - (a1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + ix - (a1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + ix + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + ix + 3, yy + 8)
@@ -677,11 +680,13 @@ Public Class Form22
                         x2 = 0
                         For i = 0 To a1.Length - 1
                             If a1.Substring(i, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, xxx2, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, xxx2 + bun2, yy - 12)
                                 x1 = xxx2 + 15 + 5
                                 xxx2 = xxx2 + 15 + 2
                                 xxx1 = 6
                                 x5 = 2
+                                x3 = xxx2
+                                x4 = a1.Length - a1.IndexOf("√")
                             ElseIf a1.Substring(i, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, xxx2 + bun2, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, xxx2 + bun2, yy - 4)
@@ -703,6 +708,9 @@ Public Class Form22
                                 End If
                             End If
                         Next
+                        If a1.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, x3 + bun2, yy - 11, x3 + bun2 + (15 * x4) - 7, yy - 11)
+                        End If
                         For i = 0 To a2.Length - 1
                             If a2.Substring(i, 1) >= "a" And a2.Substring(i, 1) <= "z" Then
                                 g3.DrawString(a2.Substring(i, 1), fonttype3, Brushes.Black,
@@ -801,6 +809,8 @@ Public Class Form22
             End If
             st = st.Remove(0, 1)
         Next
+        pic2.Dispose()
+        pic.Dispose()
     End Sub
 
     ''' <summary>
