@@ -182,7 +182,7 @@ Public Class Form25
                 g.DrawString(zst, fnt, Brushes.Black, xx + kt + 3, yy)
                 kt = kt + zst.Length * 16
                 mozi = mozi + zst.Length
-                g.DrawArc(pen1b, kt - zst.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + kt - zst.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g.DrawString("+", fnt, Brushes.Black, xx + kt + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + kt + 3, yy + 8)
@@ -302,7 +302,7 @@ Public Class Form25
                                 g.DrawString("2", fntt, Brushes.Black, xx1 + 4, yy - 12)
                                 xx1 = xx1 + 10
                             ElseIf bunsu.Substring(i, 1) >= "a" And bunsu.Substring(i, 1) <= "z" Then
-                                g.DrawString(bunsu.Substring(i, 1), fntcc, Brushes.Black, xx1, yy - 12 - 5)
+                                g.DrawString(bunsu.Substring(i, 1), fntcc, Brushes.Black, xx1, yy - 12 - 5 + 2)
                                 xx1 = xx1 + 14
                             Else
                                 g.DrawString(bunsu.Substring(i, 1), fnt, Brushes.Black, xx1, yy - 12)
@@ -379,6 +379,8 @@ Public Class Form25
             End If
             st = st.Remove(0, 1)
         Next
+        gd.Dispose()
+        imgd.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout as gyou2, character for character, but drawing on g3 (img3, 300 px wide). The
@@ -470,7 +472,7 @@ Public Class Form25
                 g3.DrawString(zst, fnt, Brushes.Black, xx + kt + 3, yy)
                 kt = kt + zst.Length * 16
                 mozi = mozi + zst.Length
-                g3.DrawArc(pen1b, kt - zst.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + kt - zst.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + kt + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + kt + 3, yy + 8)
@@ -636,6 +638,8 @@ Public Class Form25
             End If
             st = st.Remove(0, 1)
         Next
+        gd.Dispose()
+        imgd.Dispose()
     End Sub
 
     ''' <summary>
@@ -820,7 +824,7 @@ Public Class Form25
             ' Compares against slots 1 to 29, including slots not yet filled, which still hold "".
             ' Slot 30 is filled last, so leaving it out misses nothing.
             For mojoc = 1 To monnum - 1
-                If dai = mondai(mojoc) Then
+                If dai <> "" And dai = mondai(mojoc) Then
                     mojo = True
                 End If
             Next
