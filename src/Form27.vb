@@ -283,7 +283,7 @@ ByVal su As Integer)
                                                         g.DrawString(o2, fonttype1, Brushes.Black, xx + ax + 3, yy)
                                                         ax += o2.Length * 16
                                                         kk += (o2.Length)
-                                                        g.DrawArc(pen1b, ax - o2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                        g.DrawArc(pen1b, xx + ax - o2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
                                                     Else
                                                         ' Draws ± as a "+" over a "-" shifted 10 px down,
@@ -321,7 +321,7 @@ ByVal su As Integer)
                                                                             g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                                             g4.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                                                                             g.DrawImage(img4, xx + ax + 5, yy - 12, 50, 180)
-                                                                            g.FillRectangle(Brushes.White, xx + ax + 17, yy - 12, xx + ax + 25, yy)
+                                                                            g.FillRectangle(Brushes.White, xx + ax + 17, yy - 12, 8, 12)
                                                                             ax += 13
                                                                             kk += 1
                                                                             root = True
@@ -621,6 +621,8 @@ ByVal su As Integer)
             End If
             st = st.Remove(0, 1)
         Next p
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout rules as gyou2, but drawn onto img3 through g3. It has no L, ¶, ß or á handling,
@@ -640,7 +642,7 @@ ByVal su As Integer)
         ax = 0
         kk = 0
         For p = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, p) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ax, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ax += 22
