@@ -275,7 +275,7 @@ Public Class Form32
                 g.DrawString(stk1, fonttype1, Brushes.Black, xx + x0 + 3, yy)
                 x0 = x0 + stk1.Length * 16
                 y0 = y0 + stk1.Length
-                g.DrawArc(pen1b, x0 - stk1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + x0 - stk1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' "Æ" draws a plus above a minus, 10 px apart.
@@ -299,7 +299,7 @@ Public Class Form32
                 gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gc.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(imgc, xx + x0 + 5, yy - 12, 50, 180)
-                g.FillRectangle(Brushes.White, xx + x0 + 17, yy - 12, xx + x0 + 25, yy)
+                g.FillRectangle(Brushes.White, xx + x0 + 17, yy - 12, 8, 12)
 
                 x0 = x0 + 13
                 y0 = y0 + 1
@@ -375,7 +375,7 @@ Public Class Form32
                                 End If
                             End If
                         Next
-                        If st1.IndexOf("√") > 0 Then
+                        If st1.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, kaisi + mozi2, yy - 11, kaisi + mozi2 + 15 * owari - 7, yy - 11)
                         End If
                         For i3 = 0 To st2.Length - 1
@@ -549,6 +549,8 @@ Public Class Form32
 
             st = st.Remove(0, 1)
         Next
+        gc.Dispose()
+        imgc.Dispose()
     End Sub
 
     ''' <summary>
@@ -658,7 +660,7 @@ Public Class Form32
                 g3.DrawString(stk1, fonttype1, Brushes.Black, xx + x0 + 3, yy)
                 x0 = x0 + stk1.Length * 16
                 y0 = y0 + stk1.Length
-                g3.DrawArc(pen1b, x0 - stk1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + x0 - stk1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + x0 + 3, yy - 2)
@@ -708,7 +710,7 @@ Public Class Form32
                         ly = 0
                         For i3 = 0 To st1.Length - 1
                             If st1.Substring(i3, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, x2, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, x2 + mozi2, yy - 12)
                                 lx = x2 + 15 + 5
                                 x2 = x2 + 15 + 2
                                 hx = 6
