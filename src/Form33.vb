@@ -276,7 +276,7 @@ Public Class Form33
                                                         g.DrawString(mozi2, fonttype1, Brushes.Black, xx + ex + 3, yy)
                                                         ex += mozi2.Length * 16
                                                         kaisuu += mozi2.Length
-                                                        g.DrawArc(pen1b, ex - (mozi2.Length * 8) - 8, yy - 2, 0 + 24, 0 + 10, 185, 170)
+                                                        g.DrawArc(pen1b, xx + ex - (mozi2.Length * 8) - 8, yy - 2, 0 + 24, 0 + 10, 185, 170)
                                                     Else
                                                         ' A + raised 2 px stacked over a - lowered 8 px,
                                                         ' advancing 17 px.
@@ -310,7 +310,7 @@ Public Class Form33
                                                                             u.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                                             u.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                                                                             g.DrawImage(img, xx + ex + 5, yy - 12, 50, 180)
-                                                                            g.FillRectangle(Brushes.White, xx + ex + 17, yy - 12, xx + ex + 25, yy - 0)
+                                                                            g.FillRectangle(Brushes.White, xx + ex + 17, yy - 12, 8, 12)
                                                                             ex += 8 + 5
                                                                             kaisuu += 1
                                                                             rec = True
@@ -627,6 +627,8 @@ Public Class Form33
             End If
             st = st.Remove(0, 1)
         Next
+        u.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>
@@ -653,7 +655,7 @@ Public Class Form33
         For i = 1 To st.Length Step 1
 
             ' Letters: 22 px for m and w, 15 px for the rest, as in gyou2.
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ex, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ex += 3 + 5 + 13 + 1
@@ -739,7 +741,7 @@ Public Class Form33
                                                 g3.DrawString(mozi2, fonttype1, Brushes.Black, xx + ex + 3, yy)
                                                 ex += mozi2.Length * 16
                                                 kaisuu += mozi2.Length
-                                                g3.DrawArc(pen1b, ex - (mozi2.Length * 8) - 8, yy - 2, 0 + 24, 0 + 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + ex - (mozi2.Length * 8) - 8, yy - 2, 0 + 24, 0 + 10, 185, 170)
                                             Else
                                                 If Strings.Left(st, 1) = "Æ" Then
                                                     g3.DrawString("+", fonttype1, Brushes.Black, xx + ex + 3, yy - 2)
@@ -797,7 +799,7 @@ Public Class Form33
                                                                                 zb = 0
                                                                                 For ii = 0 To mozi1.Length - 1 Step 1
                                                                                     If mozi1.Substring(ii, 1) = "√" Then
-                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, oldx, yy - 12)
+                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, oldx + pros, yy - 12)
                                                                                         zu = oldx + 15 + 5
                                                                                         oldx += 15 + 2
                                                                                         kari = 6
@@ -952,6 +954,8 @@ Public Class Form33
             End If
             st = st.Remove(0, 1)
         Next
+        u.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>
