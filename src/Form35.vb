@@ -259,7 +259,7 @@ Public Class Form35
                 g.DrawString(fk, fnt, Brushes.Black, xx + ex + 3, yy)
                 ex = ex + fk.Length * 16
                 cc = cc + fk.Length
-                g.DrawArc(pen1b, ex - fk.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + ex - fk.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                 ' "Æ" stacks a plus over a minus in one 17 px cell.
                 g.DrawString("+", fnt, Brushes.Black, xx + ex + 3, yy - 2)
@@ -388,7 +388,7 @@ Public Class Form35
                                 g.DrawString("2", fntt, Brushes.Black, y2 + 4, yy - 12)
                                 y2 = y2 + 10
                             ElseIf ue.Substring(w1, 1) >= "a" And ue.Substring(w1, 1) <= "z" Then
-                                g.DrawString(ue.Substring(w1, 1), fntcc, Brushes.Black, y2, yy - 12 - 5)
+                                g.DrawString(ue.Substring(w1, 1), fntcc, Brushes.Black, y2, yy - 12 - 5 + 2)
                                 y2 = y2 + 14
                             Else
                                 g.DrawString(ue.Substring(w1, 1), fnt, Brushes.Black, y2, yy - 12)
@@ -477,6 +477,8 @@ Public Class Form35
 
             st = st.Remove(0, 1)
         Next
+        gibm.Dispose()
+        img5.Dispose()
     End Sub
     '---------------------------------------------------------------------------------------
 
@@ -605,7 +607,7 @@ Public Class Form35
                 g3.DrawString(fk, fnt, Brushes.Black, xx + ex + 3, yy)
                 ex = ex + fk.Length * 16
                 cc = cc + fk.Length
-                g3.DrawArc(pen1b, ex - fk.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + ex - fk.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + ex + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + ex + 3, yy + 8)
@@ -787,6 +789,8 @@ Public Class Form35
 
             st = st.Remove(0, 1)
         Next
+        gibm.Dispose()
+        img5.Dispose()
     End Sub
     '---------------------------------------------------------------------------------------
 
@@ -974,7 +978,7 @@ Public Class Form35
 
 
                 For num2 = 1 To su - 1 Step 1
-                    If kotass = mondai(num2) Then
+                    If kotass = mondai(num2) And kotass <> "" Then
                         oks = True
                     End If
                 Next
