@@ -401,7 +401,7 @@ Public Class Form42
                             End If
                         End If
                     Next
-                    If yy1.IndexOf("√") > 0 Then
+                    If yy1.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, w1 + y1, yy - 11, w1 + y1 + 15 * w2 - 7, yy - 11)
                     End If
                     For ii2 As Integer = 0 To yy2.Length - 1
@@ -568,6 +568,8 @@ Public Class Form42
             st = st.Remove(0, 1)
 
         Next
+        g01.Dispose()
+        img01.Dispose()
 
     End Sub
 #End Region
@@ -749,7 +751,7 @@ Public Class Form42
                     nnn = 0
                     For i As Integer = 0 To yy1.Length - 1
                         If yy1.Substring(i, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, CSng(x1), CSng(yy - 12))
+                            g3.DrawString("√", fonttype1, Brushes.Black, CSng(x1 + y1), CSng(yy - 12))
                             z2 = x1 + 15 + 5
                             x1 = x1 + 15 + 2
                             zzz = 6
@@ -886,6 +888,8 @@ Public Class Form42
             st = st.Remove(0, 1)
 
         Next
+        g01.Dispose()
+        img01.Dispose()
 
     End Sub
 #End Region
