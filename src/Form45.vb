@@ -223,7 +223,7 @@ Public Class Form45
                 g.DrawString(ue, fnt, Brushes.Black, xx + pix + 3, yy)
                 pix += ue.Length * 16
                 piy += ue.Length
-                g.DrawArc(pen1b, pix - ue.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + pix - ue.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g.DrawString("+", fnt, Brushes.Black, xx + pix + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + pix + 3, yy + 8)
@@ -440,6 +440,8 @@ Public Class Form45
             End If
             st = st.Remove(0, 1)
         Next
+        g22.Dispose()
+        img222.Dispose()
     End Sub
 
     ''' <summary>
@@ -542,7 +544,7 @@ Public Class Form45
                 g3.DrawString(ue, fnt, Brushes.Black, xx + pix + 3, yy)
                 pix += ue.Length * 16
                 piy += ue.Length
-                g3.DrawArc(pen1b, pix - ue.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + pix - ue.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + pix + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + pix + 3, yy + 8)
@@ -725,6 +727,8 @@ Public Class Form45
             End If
             st = st.Remove(0, 1)
         Next
+        g22.Dispose()
+        img222.Dispose()
     End Sub
     ''' <summary>
     ''' Builds problems for the 30 slots from the codes in ComboBox1 to ComboBox30. For slot n,
@@ -877,9 +881,9 @@ Public Class Form45
 
                 ' The same code is asked for again while the text matches any of slots 1 to 29, so
                 ' no two slots get the same problem. Slots not yet filled still hold "" from the
-                ' reset and take part in the comparison.
+                ' reset, so an empty result is not compared.
                 For i = 1 To monnum - 1
-                    If LI = mondai(i) Then chk = True
+                    If LI <> "" And LI = mondai(i) Then chk = True
                 Next
             Loop While chk = True
             mondai(za) = LI
