@@ -283,7 +283,7 @@ Public Class Form47
                                                             g.DrawString(moji1, fonttype1, Brushes.Black, xx + sus + 3, yy)
                                                             sus = sus + moji1.Length * 16
                                                             susu = susu + moji1.Length
-                                                            g.DrawArc(pen1b, sus - moji1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                            g.DrawArc(pen1b, xx + sus - moji1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                                         Else
                                                             ' Plus-minus sign: a + with a - drawn 10 px lower,
                                                             ' 17 px wide in all.
@@ -336,7 +336,7 @@ Public Class Form47
                                                                                 grroot.DrawString("√", fonttype1, Brushes.Black, -7, 0)
 
                                                                                 g.DrawImage(imgroot, xx + sus + 5, yy - 12, 50, 180)
-                                                                                g.FillRectangle(Brushes.White, xx + sus + 17, yy - 12, xx + sus + 25, yy)
+                                                                                g.FillRectangle(Brushes.White, xx + sus + 17, yy - 12, 8, 12)
                                                                                 sus = sus + 13
                                                                                 susu = susu + 1
                                                                                 r1t = True
@@ -433,7 +433,7 @@ Public Class Form47
                                                                                                     End If
 
                                                                                                 Next
-                                                                                                If s1.IndexOf("√") > 0 Then
+                                                                                                If s1.IndexOf("√") >= 0 Then
                                                                                                     ' The top bar starts just after the root sign and
                                                                                                     ' spans 15 px for each of the s2u2 characters from
                                                                                                     ' the root to the end, less 7. For example, 2√3
@@ -674,6 +674,8 @@ Public Class Form47
             End If
             st = st.Remove(0, 1)
         Next
+        grroot.Dispose()
+        imgroot.Dispose()
     End Sub
     ''' <summary>
     ''' Follows the same layout rules as gyou2 but draws onto g3, the 300 x 600 img3, instead of the
@@ -692,7 +694,7 @@ Public Class Form47
         For i As Integer = 1 To st.Length
 
             'ベクトル
-            If (Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, i) <= "z") Then
+            If (Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z") Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + sus, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     sus = sus + 22
@@ -1102,6 +1104,7 @@ Public Class Form47
         ' Thirty problems in two columns of 15. Row i is at y = 121 * i - 40, with its answer 50
         ' px lower. For example, i = 1 gives 81 and 131, and i = 15 gives 1775 and 1825, inside
         ' the 1935 px height. Column 2 uses i - 15 to reuse the same rows.
+        If monnum <> 10 Then
         For i As Integer = 1 To 30
             If i <= 15 Then
                 ' Problems 10 to 15 start 14 px further left than 1 to 9, the width of one
@@ -1121,6 +1124,7 @@ Public Class Form47
             End If
 
         Next
+        End If
 
         ' When monnum is 10, each problem is drawn with " =" and its answer on the same row.
         If monnum = 10 Then
