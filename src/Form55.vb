@@ -223,7 +223,7 @@ Public Class Form55
                 g.DrawString(s2, fnt, Brushes.Black, xx + hx + 3, yy)
                 hx = hx + s2.Length * 16
                 w = w + s2.Length
-                g.DrawArc(pen1b, hx - s2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + hx - s2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then '±
                 ' ± is built from a + with a - drawn 10 px lower.
                 g.DrawString("+", fnt, Brushes.Black, xx + hx + 3, yy - 2)
@@ -422,6 +422,8 @@ Public Class Form55
             End If
             st = st.Remove(0, 1)
         Next
+        g0.Dispose()
+        img0.Dispose()
     End Sub
     ''' <summary>
     ''' Same markup, wrapping and padding rules as gyou2, but draws through g3 onto img3. img3 is
@@ -517,7 +519,7 @@ Public Class Form55
                 g3.DrawString(s2, fnt, Brushes.Black, xx + hx + 3, yy)
                 hx = hx + s2.Length * 16
                 w = w + s2.Length
-                g3.DrawArc(pen1b, hx - s2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + hx - s2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then '±
                 g3.DrawString("+", fnt, Brushes.Black, xx + hx + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + hx + 3, yy + 8)
@@ -688,6 +690,8 @@ Public Class Form55
             End If
             st = st.Remove(0, 1)
         Next
+        g0.Dispose()
+        img0.Dispose()
     End Sub
     ''' <summary>
     ''' Fills mondai(1..30) with a problem text and monkotas(1..30) with its answer, one per slot,
