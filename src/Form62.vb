@@ -310,7 +310,7 @@ Public Class Form62
                                                             g.DrawString(su2, fonttype1, Brushes.Black, xx + suu2 + 3, yy)
                                                             suu2 = suu2 + su2.Length * 16
                                                             suu3 = suu3 + su2.Length
-                                                            g.DrawArc(pen1b, suu2 - su2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)  '線
+                                                            g.DrawArc(pen1b, xx + suu2 - su2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)  '線
                                                         Else                                        '±を表示する
                                                             ' ± is built from a + and a - drawn 10 px apart
                                                             ' vertically, and the pair advances 17 px.
@@ -343,7 +343,7 @@ Public Class Form62
                                                                                 g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                                                 g2.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                                                                                 g.DrawImage(img2, xx + suu2 + 5, yy - 12, 50, 180)
-                                                                                g.FillRectangle(Brushes.White, xx + suu2 + 17, yy - 12, xx + suu2 + 25, yy)      '角を切る
+                                                                                g.FillRectangle(Brushes.White, xx + suu2 + 17, yy - 12, 8, 12)      '角を切る
                                                                                 suu2 = suu2 + 13
                                                                                 suu3 = suu3 + 1
                                                                                 butsu = True
@@ -453,7 +453,7 @@ Public Class Form62
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
-                                                                                                If suu4.IndexOf("√") > 0 Then
+                                                                                                If suu4.IndexOf("√") >= 0 Then
                                                                                                     g.DrawLine(pen1b, sx1 + sukima4, yy - 11, sx1 + sukima4 + 15 * sy2 - 7, yy - 11)    '上線4
                                                                                                 End If
                                                                                                 ' Denominator characters sit on a fixed 15 px grid
@@ -688,6 +688,8 @@ Public Class Form62
             End If
             st = st.Remove(0, 1)
         Next
+        g2.Dispose()
+        img2.Dispose()
 
     End Sub
     ''' <summary>
@@ -811,7 +813,7 @@ Public Class Form62
                                                     g3.DrawString(su2, fonttype1, Brushes.Black, xx + suu2 + 3, yy)
                                                     suu2 = suu2 + su2.Length * 16
                                                     suu3 = suu3 + su2.Length
-                                                    g3.DrawArc(pen1b, suu2 - su2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)  '線
+                                                    g3.DrawArc(pen1b, xx + suu2 - su2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)  '線
                                                 Else                                        '±を表示する
                                                     If Strings.Left(st, 1) = "Æ" Then        'Æ
                                                         g3.DrawString("+", fonttype1, Brushes.Black, xx + suu2 + 3, yy - 2)
