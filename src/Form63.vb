@@ -263,7 +263,7 @@ Public Class Form63
                 g.DrawString(za, fonttype1, Brushes.Black, xx + p + 3, yy)
                 p = p + za.Length * 16
                 q = q + za.Length
-                g.DrawArc(pen1b, p - za.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + p - za.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g.DrawString("+", fonttype1, Brushes.Black, xx + p + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + p + 3, yy + 8)
@@ -285,7 +285,7 @@ Public Class Form63
                 gs.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gs.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(imgs, xx + p + 5, yy - 12, 50, 180)
-                g.FillRectangle(Brushes.White, xx + p + 17, yy - 12, xx + p + 25, yy)
+                g.FillRectangle(Brushes.White, xx + p + 17, yy - 12, 8, 12)
                 p += 13
                 q += 1
                 okusuji = True
@@ -305,6 +305,7 @@ Public Class Form63
                     st = st.Remove(0, n) + "                    　 "
 
                     p += 2
+                    zz = 0
                     ' A numerator of "0" is drawn as a plain 0. A denominator of "1" draws the
                     ' numerator inline with no bar.
                     If nesu = "0" Then
@@ -374,7 +375,7 @@ Public Class Form63
                                 End If
                             End If
                         Next
-                        If nesu.IndexOf("√") > 0 Then
+                        If nesu.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, zz1 + zt, yy - 11, zz1 + zt + 15 * (zzz) - 7, yy - 11)
                         End If
 
@@ -555,6 +556,8 @@ Public Class Form63
             End If
             st = st.Remove(0, 1)
         Next
+        gs.Dispose()
+        imgs.Dispose()
 
     End Sub
 
@@ -589,7 +592,7 @@ Public Class Form63
         p = 0
         q = 0
         For i As Integer = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + p, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     p += 22
@@ -666,7 +669,7 @@ Public Class Form63
                 g3.DrawString(za, fonttype1, Brushes.Black, xx + p + 3, yy)
                 p = p + za.Length * 16
                 q = q + za.Length
-                g3.DrawArc(pen1b, p - za.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + p - za.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + p + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + p + 3, yy + 8)
@@ -712,11 +715,13 @@ Public Class Form63
                     zz2 = 0
                     For i1 As Integer = 0 To nesu.Length - 1 'ne
                         If nesu.Substring(i1, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, zp, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, zp + zt, yy - 12)
                             zr = zp + 15 + 5
                             zp = zp + 15 + 2
                             zq = 6
                             s = 2
+                            zz1 = zp
+                            zzz = nesu.Length - nesu.IndexOf("√")
                         ElseIf nesu.Substring(i1, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, zp + zt, yy - 14)
                             g3.DrawString("-", fonttype1, Brushes.Black, zp + zt, yy - 4)
@@ -737,6 +742,9 @@ Public Class Form63
                             End If
                         End If
                     Next
+                    If nesu.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, zz1 + zt, yy - 11, zz1 + zt + 15 * (zzz) - 7, yy - 11)
+                    End If
 
                     For i1 As Integer = 0 To mesu.Length - 1
                         If mesu.Substring(i1, 1) >= "a" And mesu.Substring(i1, 1) <= "z" Then
@@ -844,6 +852,8 @@ Public Class Form63
             End If
             st = st.Remove(0, 1)
         Next
+        gs.Dispose()
+        imgs.Dispose()
 
     End Sub
 
