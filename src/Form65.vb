@@ -238,7 +238,7 @@ Public Class Form65
                                                 g.DrawString(str1, fnt, Brushes.Black, xx + ma + 3, yy)
                                                 ma = ma + str1.Length * 16
                                                 kk = kk + str1.Length
-                                                g.DrawArc(pen1b, ma - str1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g.DrawArc(pen1b, xx + ma - str1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 ' Draws a "+" above a "-" in a single 17 px cell.
                                                 If Strings.Left(st, 1) = "Æ" Then
@@ -510,6 +510,8 @@ Public Class Form65
             ' the closing marker of a token.
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same markup and wrapping as gyou2, but draws onto img3 (300x600) through g3. A
@@ -605,7 +607,7 @@ Public Class Form65
                                                 g3.DrawString(str1, fnt, Brushes.Black, xx + ma + 3, yy)
                                                 ma = ma + str1.Length * 16
                                                 kk = kk + str1.Length
-                                                g3.DrawArc(pen1b, ma - str1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + ma - str1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 If Strings.Left(st, 1) = "Æ" Then
                                                     g3.DrawString("+", fnt, Brushes.Black, xx + ma + 3, yy - 2)
@@ -822,6 +824,8 @@ Public Class Form65
 
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Fills mondai and monkotas at indices 1 to 30, in slot order, from the codes in ComboBox1 to
@@ -1010,7 +1014,7 @@ Public Class Form65
                     ' the empty strings set at the top of the method. The loop has no retry limit,
                     ' so a problem type must be able to produce at least as many different
                     ' question texts as the number of slots that use it.
-                    If s2 = mondai(n) Then loop1 = True
+                    If s2 <> "" AndAlso s2 = mondai(n) Then loop1 = True
                 Next
             Loop While loop1 = True
 
