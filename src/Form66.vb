@@ -269,7 +269,7 @@ Public Class Form66
                                                             Lsu += ss.Length
                                                             ' An arch 24 by 10 px, sweeping 170° from 185°: the
                                                             ' upper half of a flat ellipse.
-                                                            g.DrawArc(pen1b, W - (ss.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                                                            g.DrawArc(pen1b, xx + W - (ss.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
                                                         Else
                                                             ' Stacks "+" 10 px above "-" to form a plus-minus
                                                             ' sign 17 px wide.
@@ -305,7 +305,7 @@ Public Class Form66
                                                                                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                                                 g5.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                                                                                 g.DrawImage(img5, xx + W + 5, yy - 12, 50, 180)
-                                                                                g.FillRectangle(Brushes.White, xx + W + 17, yy - 12, xx + W + 25, yy)
+                                                                                g.FillRectangle(Brushes.White, xx + W + 17, yy - 12, 8, 12)
                                                                                 W += 13
                                                                                 Lsu += 1
                                                                                 sansuzedoka = True
@@ -640,6 +640,7 @@ Public Class Form66
 
         Next
 
+        g5.Dispose() : img5.Dispose()
     End Sub
     ''' <summary>
     ''' Same markup and layout as gyou2, but drawn on g3, the 300×600 img3, so anything outside that
@@ -750,7 +751,7 @@ Public Class Form66
                                                     g3.DrawString(zedoka, fonttype1, Brushes.Black, xx + W + 3, yy)
                                                     W += zedoka.Length * 16
                                                     Lsu += zedoka.Length
-                                                    g3.DrawArc(pen1b, W - (zedoka.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                                                    g3.DrawArc(pen1b, xx + W - (zedoka.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
                                                 Else
                                                     If Strings.Left(st, 1) = "Æ" Then '±
                                                         g3.DrawString("+", fonttype1, Brushes.Black, xx + W + 3, yy - 2)
@@ -798,7 +799,7 @@ Public Class Form66
                                                                                     Dim jd As Integer = 0 : Dim jxx As Integer = 0 : Dim jxxx As Integer = 0 : ks2 = 0
                                                                                     For u As Integer = 0 To ss.Length - 1
                                                                                         If ss.Substring(u, 1) = "√" Then  '　分数　ルート　√1/2
-                                                                                            g3.DrawString("√", fonttype1, Brushes.Black, jx, yy - 12)
+                                                                                            g3.DrawString("√", fonttype1, Brushes.Black, jx + ks, yy - 12)
                                                                                             jxx = jx + 15 + 5 : jx = jx + 15 + 2 : jd = 6 : ks2 = 2
                                                                                         Else
                                                                                             If ss.Substring(u, 1) = "Æ" Then  '　分数　±　複合数字の型は＋−
