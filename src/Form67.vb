@@ -295,7 +295,7 @@ Public Class Form67
                 g.DrawString(xxstr, fonttype1, Brushes.Black, CSng(xx + xx1 + 3), CSng(yy))
                 xx1 = xx1 + xxstr.Length * 16
                 modx = modx + xxstr.Length
-                g.DrawArc(pen1b, xx1 - xxstr.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + xx1 - xxstr.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then 'ー（＊注意　Æ Ç は Ï ï と異なる）
                 ' A "+" drawn above a "-" with a 10 px offset forms a plus-minus sign.
@@ -319,7 +319,7 @@ Public Class Form67
                 dg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 dg.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(img, xx + xx1 + 5, yy - 12, 50, 180)   '√
-                g.FillRectangle(Brushes.White, xx + xx1 + 17, yy - 12, xx + xx1 + 25, yy)
+                g.FillRectangle(Brushes.White, xx + xx1 + 17, yy - 12, 8, 12)
                 xx1 = xx1 + 13
                 modx = modx + 1
                 ' rutoLine puts an overline at yy-12 over the next fraction or plain character
@@ -413,7 +413,7 @@ Public Class Form67
                                 End If
                             End If
                         Next
-                        If xxstr.IndexOf("√") > 0 Then
+                        If xxstr.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, sqx + xx2, yy - 11, sqx + xx2 + 15 * sqn - 7, yy - 11)
                         End If
 
@@ -587,6 +587,8 @@ Public Class Form67
             End If
             st = st.Remove(0, 1)
         Next
+        dg.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same markers and wrap rules as gyou2 but draws on g3 (img3). Þ, Ý, ¶, ß and á are
@@ -700,7 +702,7 @@ Public Class Form67
                 g3.DrawString(yystr, fonttype1, Brushes.Black, CSng(xx + xx1 + 3), CSng(yy))
                 xx1 = xx1 + yystr.Length * 16
                 modx = modx + yystr.Length
-                g3.DrawArc(pen1b, xx1 - yystr.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + xx1 - yystr.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then 'ー（＊注意　Æ Ç は Ï ï と異なる）
                 g3.DrawString("+", fonttype1, Brushes.Black, CSng(xx + xx1 + 3), CSng(yy - 2))
@@ -750,7 +752,7 @@ Public Class Form67
                     pmx = 0
                     For i As Integer = 0 To xxstr.Length - 1
                         If xxstr.Substring(i, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, CSng(xx3), CSng(yy - 12))
+                            g3.DrawString("√", fonttype1, Brushes.Black, CSng(xx3 + xx2), CSng(yy - 12))
                             rootx = xx3 + 15 + 5
                             xx3 = xx3 + 15 + 2
                             xx4 = 6
@@ -875,6 +877,8 @@ Public Class Form67
             End If
             st = st.Remove(0, 1)
         Next
+        dg.Dispose()
+        img.Dispose()
 
     End Sub
 
@@ -934,6 +938,7 @@ Public Class Form67
         ' There are two columns of 15 rows, 121 px apart. Row n's problem is at 121n-40 and its
         ' answer 50 px below. For example, n = 15 puts the answer at y = 1825, inside the 1935 px
         ' sheet.
+        If monnum <> 10 Then
         For n As Integer = 1 To 30
             If n <= 15 Then
                 ' Rows 10 to 15 start 14 px further left, one half-width character, so the text
@@ -952,6 +957,7 @@ Public Class Form67
                 gyou2(686, 121 * (n - 15) - 40 + 50, "    =" & monkotas(n), 35)
             End If
         Next
+        End If
 
         ' With monnum = 10, each problem and its answer are drawn together on one line at the
         ' problem's position.
