@@ -729,7 +729,7 @@ ByVal su As Integer)
                                                     g3.DrawString(o2, fonttype1, Brushes.Black, xx + ax + 3, yy)
                                                     ax += o2.Length * 16
                                                     kk += (o2.Length)
-                                                    g3.DrawArc(pen1b, ax - o2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                    g3.DrawArc(pen1b, xx + ax - o2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
                                                 Else
                                                     If Strings.Left(st, 1) = "Æ" Then

@@ -245,7 +245,7 @@ Public Class Form37
                 g.DrawString(mozi1, fonttype1, Brushes.Black, xx + gx + 3, yy)        '文字出力
                 gx = gx + mozi1.Length * 16
                 gyy = gyy + mozi1.Length
-                g.DrawArc(pen1b, gx - mozi1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + gx - mozi1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then   '複合√記号(+-)
                 g.DrawString("+", fonttype1, Brushes.Black, xx + gx + 3, yy - 2)        '文字出力
                 g.DrawString("-", fonttype1, Brushes.Black, xx + gx + 3, yy + 8)        '文字出力
@@ -590,7 +590,7 @@ Public Class Form37
                 g3.DrawString(mozi1, fonttype1, Brushes.Black, xx + gx + 3, yy)        '文字出力
                 gx = gx + mozi1.Length * 16
                 gyy = gyy + mozi1.Length
-                g3.DrawArc(pen1b, gx - mozi1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + gx - mozi1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then   '複合√記号(+-)
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + gx + 3, yy - 2)        '文字出力
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + gx + 3, yy + 8)        '文字出力

@@ -180,7 +180,7 @@ Public Class Form41
                 g.DrawString(aa, fnt, Brushes.Black, xx + o + 3, yy)    '中を描く
                 o = o + aa.Length * 16  '半角幅
                 k = k + aa.Length
-                g.DrawArc(pen1b, o - aa.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + o - aa.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then '±
                 g.DrawString("+", fnt, Brushes.Black, xx + o + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + o + 3, yy + 8)
@@ -514,7 +514,7 @@ Public Class Form41
                 g3.DrawString(aa, fnt, Brushes.Black, xx + o + 3, yy)    '中を描く
                 o = o + aa.Length * 16  '半角幅
                 k = k + aa.Length
-                g3.DrawArc(pen1b, o - aa.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + o - aa.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then '±
                 g3.DrawString("+", fnt, Brushes.Black, xx + o + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + o + 3, yy + 8)

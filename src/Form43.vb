@@ -313,7 +313,7 @@ Public Class Form43
                 kazu7 = kazu7 + bun.Length
                 ' The arc sweeps 170° from 185°. GDI+ angles run clockwise with y pointing down,
                 ' so this is the top half of a 24×10 ellipse.
-                g.DrawArc(pen1b, kazu6 - (bun.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + kazu6 - (bun.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' ± is built from a "+" and a "-" drawn 10 px apart.
@@ -741,7 +741,7 @@ Public Class Form43
                 g3.DrawString(bun, fonttype1, Brushes.Black, xx + kazu6 + 3, yy)
                 kazu6 = kazu6 + bun.Length * 16
                 kazu7 = kazu7 + bun.Length
-                g3.DrawArc(pen1b, kazu6 - (bun.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + kazu6 - (bun.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + kazu6 + 3, yy - 2)

@@ -791,7 +791,7 @@ Public Class Form47
                                                     g3.DrawString(moji1, fonttype1, Brushes.Black, xx + sus + 3, yy)
                                                     sus = sus + moji1.Length * 16
                                                     susu = susu + moji1.Length
-                                                    g3.DrawArc(pen1b, sus - moji1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                    g3.DrawArc(pen1b, xx + sus - moji1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                                 Else
                                                     If (Microsoft.VisualBasic.Left(st, 1) = "Æ") Then
 

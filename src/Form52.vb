@@ -229,7 +229,7 @@ Public Class Form52
                 g.DrawString(nn3, fonttype1, Brushes.Black, xx + ma + 3, yy)
                 ma = ma + nn3.Length * 16
                 sum = sum + nn3.Length
-                g.DrawArc(pen1b, ma - nn3.Length * 8 - 8, +yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + ma - nn3.Length * 8 - 8, +yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g.DrawString("+", fonttype1, Brushes.Black, xx + ma + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + ma + 3, yy + 8)
@@ -635,7 +635,7 @@ Public Class Form52
                 g3.DrawString(nn3, fonttype1, Brushes.Black, xx + ma + 3, yy)
                 ma = ma + nn3.Length * 16
                 sum = sum + nn3.Length
-                g3.DrawArc(pen1b, ma - nn3.Length * 8 - 8, +yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + ma - nn3.Length * 8 - 8, +yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + ma + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + ma + 3, yy + 8)

@@ -276,7 +276,7 @@ Public Class Form53
                                                         g.DrawString(mozi2, fonttype1, Brushes.Black, xx + ex + 3, yy)
                                                         ex += mozi2.Length * 16
                                                         kaisuu += mozi2.Length
-                                                        g.DrawArc(pen1b, ex - (mozi2.Length * 8) - 8, yy - 2, 0 + 24, 0 + 10, 185, 170)
+                                                        g.DrawArc(pen1b, xx + ex - (mozi2.Length * 8) - 8, yy - 2, 0 + 24, 0 + 10, 185, 170)
                                                     Else
                                                         ' A + raised 2 px stacked over a - lowered 8 px,
                                                         ' advancing 17 px.
@@ -739,7 +739,7 @@ Public Class Form53
                                                 g3.DrawString(mozi2, fonttype1, Brushes.Black, xx + ex + 3, yy)
                                                 ex += mozi2.Length * 16
                                                 kaisuu += mozi2.Length
-                                                g3.DrawArc(pen1b, ex - (mozi2.Length * 8) - 8, yy - 2, 0 + 24, 0 + 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + ex - (mozi2.Length * 8) - 8, yy - 2, 0 + 24, 0 + 10, 185, 170)
                                             Else
                                                 If Strings.Left(st, 1) = "Æ" Then
                                                     g3.DrawString("+", fonttype1, Brushes.Black, xx + ex + 3, yy - 2)

@@ -269,7 +269,7 @@ Public Class Form56
                                                             Lsu += ss.Length
                                                             ' An arch 24 by 10 px, sweeping 170° from 185°: the
                                                             ' upper half of a flat ellipse.
-                                                            g.DrawArc(pen1b, W - (ss.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                                                            g.DrawArc(pen1b, xx + W - (ss.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
                                                         Else
                                                             ' Stacks "+" 10 px above "-" to form a plus-minus
                                                             ' sign 17 px wide.
@@ -750,7 +750,7 @@ Public Class Form56
                                                     g3.DrawString(zedoka, fonttype1, Brushes.Black, xx + W + 3, yy)
                                                     W += zedoka.Length * 16
                                                     Lsu += zedoka.Length
-                                                    g3.DrawArc(pen1b, W - (zedoka.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                                                    g3.DrawArc(pen1b, xx + W - (zedoka.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
                                                 Else
                                                     If Strings.Left(st, 1) = "Æ" Then '±
                                                         g3.DrawString("+", fonttype1, Brushes.Black, xx + W + 3, yy - 2)

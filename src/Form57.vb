@@ -295,7 +295,7 @@ Public Class Form57
                 g.DrawString(xxstr, fonttype1, Brushes.Black, CSng(xx + xx1 + 3), CSng(yy))
                 xx1 = xx1 + xxstr.Length * 16
                 modx = modx + xxstr.Length
-                g.DrawArc(pen1b, xx1 - xxstr.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + xx1 - xxstr.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then 'ー（＊注意　Æ Ç は Ï ï と異なる）
                 ' A "+" drawn above a "-" with a 10 px offset forms a plus-minus sign.
@@ -700,7 +700,7 @@ Public Class Form57
                 g3.DrawString(yystr, fonttype1, Brushes.Black, CSng(xx + xx1 + 3), CSng(yy))
                 xx1 = xx1 + yystr.Length * 16
                 modx = modx + yystr.Length
-                g3.DrawArc(pen1b, xx1 - yystr.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + xx1 - yystr.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then 'ー（＊注意　Æ Ç は Ï ï と異なる）
                 g3.DrawString("+", fonttype1, Brushes.Black, CSng(xx + xx1 + 3), CSng(yy - 2))
