@@ -202,7 +202,7 @@ Public Class Form11
                 gk.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gk.DrawString("√", fnt, Brushes.Black, -7, 0)
                 g.DrawImage(imgk, xx + o + 5, yy - 12, 50, 180)
-                g.FillRectangle(Brushes.White, xx + o + 17, yy - 12, xx + o + 25, yy)
+                g.FillRectangle(Brushes.White, xx + o + 17, yy - 12, 8, 12)
                 o = o + 13
                 k = k + 1
                 fl = True

@@ -310,7 +310,7 @@ Public Class Form13
                                                                             u.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                                             u.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                                                                             g.DrawImage(img, xx + ex + 5, yy - 12, 50, 180)
-                                                                            g.FillRectangle(Brushes.White, xx + ex + 17, yy - 12, xx + ex + 25, yy - 0)
+                                                                            g.FillRectangle(Brushes.White, xx + ex + 17, yy - 12, 8, 12)
                                                                             ex += 8 + 5
                                                                             kaisuu += 1
                                                                             rec = True

@@ -268,7 +268,7 @@ Public Class Form37
                 gx2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gx2.DrawString("√", fonttype1, Brushes.Black, -7, 0)        '文字出力
                 g.DrawImage(imag, xx + gx + 5, yy - 12, 50, 180)
-                g.FillRectangle(Brushes.White, xx + gx + 17, yy - 12, xx + gx + 25, yy)
+                g.FillRectangle(Brushes.White, xx + gx + 17, yy - 12, 8, 12)
                 gx = gx + 13
                 gyy = gyy + 1
                 ' ¶ sets hituyou, so the next fraction in this string gets an overline from X to

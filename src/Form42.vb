@@ -324,7 +324,7 @@ Public Class Form42
                 ' spans a stacked fraction. bb2 and x2 hold its start, so its overline is drawn
                 ' only after the following fraction token has been laid out.
                 g.DrawImage(img01, xx + x + 5, yy - 12, 50, 180)
-                g.FillRectangle(Brushes.White, xx + x + 17, yy - 12, xx + x + 25, yy)
+                g.FillRectangle(Brushes.White, xx + x + 17, yy - 12, 8, 12)
                 x = x + 13
                 n = n + 1
                 bb2 = True

@@ -341,7 +341,7 @@ Public Class Form43
                 g5.DrawString("√", fonttype1, Brushes.Black, -7, 0)
 
                 g.DrawImage(img5, xx + kazu6 + 5, yy - 12, 50, 180)
-                g.FillRectangle(Brushes.White, xx + kazu6 + 17, yy - 12, xx + kazu6 + 25, yy)
+                g.FillRectangle(Brushes.White, xx + kazu6 + 17, yy - 12, 8, 12)
                 kazu6 = kazu6 + 13
                 kazu7 = kazu7 + 1
                 flgti = True

@@ -251,7 +251,7 @@ Public Class Form52
                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g5.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(gg, xx + ma + 5, yy - 12, 50, 180)
-                g.FillRectangle(Brushes.White, xx + ma + 17, yy - 12, xx + ma + 17 + 8, yy)
+                g.FillRectangle(Brushes.White, xx + ma + 17, yy - 12, 8, 12)
                 ma = ma + 13
                 sum = sum + 1
                 su4 = True

@@ -305,7 +305,7 @@ Public Class Form56
                                                                                 g5.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                                                 g5.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                                                                                 g.DrawImage(img5, xx + W + 5, yy - 12, 50, 180)
-                                                                                g.FillRectangle(Brushes.White, xx + W + 17, yy - 12, xx + W + 25, yy)
+                                                                                g.FillRectangle(Brushes.White, xx + W + 17, yy - 12, 8, 12)
                                                                                 W += 13
                                                                                 Lsu += 1
                                                                                 sansuzedoka = True

@@ -319,7 +319,7 @@ Public Class Form57
                 dg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 dg.DrawString("√", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(img, xx + xx1 + 5, yy - 12, 50, 180)   '√
-                g.FillRectangle(Brushes.White, xx + xx1 + 17, yy - 12, xx + xx1 + 25, yy)
+                g.FillRectangle(Brushes.White, xx + xx1 + 17, yy - 12, 8, 12)
                 xx1 = xx1 + 13
                 modx = modx + 1
                 ' rutoLine puts an overline at yy-12 over the next fraction or plain character
