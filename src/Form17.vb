@@ -354,7 +354,7 @@ Public Class Form17
                             End If
                         Next
 
-                        If st1.IndexOf("√") > 0 Then
+                        If st1.IndexOf("√") >= 0 Then
 
                             g.DrawLine(pen1b, u + kl, yy - 11, u + kl + 15 * so - 7, yy - 11)
                         End If

@@ -273,7 +273,7 @@ Public Class Form21
                                 End If
                             End If
                         Next
-                        If bunshi.IndexOf("√") > 0 Then
+                        If bunshi.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, zzx + oox, yy - 11, zzx + oox + 15 * zz - 7, yy - 11)
                         End If
                         For k5 = 0 To bunbo.Length - 1

@@ -361,9 +361,8 @@ Public Class Form22
                                 End If
                             End If
                         Next
-                        ' Only a root after the first numerator character gets an overline in this
-                        ' branch; one at index 0 draws none here.
-                        If a1.IndexOf("√") > 0 Then
+                        ' A root anywhere in the numerator gets an overline in this branch.
+                        If a1.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, x3 + bun2, yy - 11, x3 + bun2 + (15 * x4) - 7, yy - 11)
                         End If
                         For i = 0 To a2.Length - 1

@@ -411,9 +411,9 @@ ByVal su As Integer)
                                                                                             End If
                                                                                         Next
                                                                                         ' The overline covers ysx characters at 15 px each,
-                                                                                        ' minus 7. It is drawn only when the radical is not
-                                                                                        ' the first numerator character.
-                                                                                        If ta1.IndexOf("√") > 0 Then
+                                                                                        ' minus 7. It is drawn whenever the numerator holds
+                                                                                        ' a radical.
+                                                                                        If ta1.IndexOf("√") >= 0 Then
                                                                                             g.DrawLine(pen1b, rootx + sx, yy - 11, rootx + sx + 15 * ysx - 7, yy - 11)
                                                                                         End If
                                                                                         For pb As Integer = 0 To ta2.Length - 1

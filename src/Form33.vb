@@ -407,10 +407,9 @@ Public Class Form33
                                                                                                     End If
                                                                                                 End If
                                                                                             Next
-                                                                                            ' The bar is drawn only when √ is found past index
-                                                                                            ' 0. It runs 15*ex1 - 7 px from just after the √: 23
-                                                                                            ' px for "2√3".
-                                                                                            If mozi1.IndexOf("√") > 0 Then
+                                                                                            ' The bar is drawn whenever the numerator holds a √.
+                                                                                            ' It runs 15*ex1 - 7 px from just after the √: 23 px for "2√3".
+                                                                                            If mozi1.IndexOf("√") >= 0 Then
                                                                                                 g.DrawLine(pen1b, ex0 + pros, yy - 11, ex0 + pros + 15 * ex1 - 7, yy - 11)
                                                                                             End If
 

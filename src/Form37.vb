@@ -336,7 +336,7 @@ Public Class Form37
                             End If
                         End If
                     Next
-                    If mozi1.IndexOf("√") > 0 Then
+                    If mozi1.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, sq + movex, yy - 11, sq + movex + 15 * sq2 - 7, yy - 11)
                     End If
                     For i = 0 To mozi2.Length - 1

@@ -421,10 +421,9 @@ Public Class Form43
                             End If
                         Next
 
-                        If bun.IndexOf("√") > 0 Then
+                        If bun.IndexOf("√") >= 0 Then
                             ' Overbar length is 15 px per character from the √ on, less 7.
-                            ' Example: "2√3" gives kazu24 = 2 and a 23 px bar. It is drawn only
-                            ' when the √ is not the first character.
+                            ' Example: "2√3" gives kazu24 = 2 and a 23 px bar.
                             g.DrawLine(pen1b, xx2 + kazu14, yy - 11, xx2 + kazu14 + (15 * kazu24) - 7, yy - 11)
                         End If
 

@@ -333,7 +333,7 @@ Public Class Form52
                         Next
 
 
-                        If ko.IndexOf("√") > 0 Then
+                        If ko.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, saigoya_x + kk, yy - 11, saigoya_x + kk + 15 * saigoya_suu - 7, yy - 11)
                         End If
                         ' Denominator characters sit 15 px apart from xx + ma + 5, whatever their

@@ -407,10 +407,10 @@ Public Class Form56
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
-                                                                                                ' The overline is drawn only when the root sign is
-                                                                                                ' not the first numerator character. Its length is
+                                                                                                ' The overline is drawn whenever the numerator holds
+                                                                                                ' a root sign. Its length is
                                                                                                 ' 15 px per character from the root on, minus 7.
-                                                                                                If (ss.IndexOf("√")) > 0 Then
+                                                                                                If (ss.IndexOf("√")) >= 0 Then
                                                                                                     g.DrawLine(pen1b, jx2 + ks, yy - 11, jx2 + ks + (15 * rootsu) - 7, yy - 11)
                                                                                                 End If
                                                                                                 '下の数字

@@ -413,7 +413,7 @@ Public Class Form57
                                 End If
                             End If
                         Next
-                        If xxstr.IndexOf("√") > 0 Then
+                        If xxstr.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, sqx + xx2, yy - 11, sqx + xx2 + 15 * sqn - 7, yy - 11)
                         End If
 
