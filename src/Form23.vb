@@ -652,7 +652,7 @@ Public Class Form23
         For i = 1 To st.Length Step 1
 
             ' Letters: 22 px for m and w, 15 px for the rest, as in gyou2.
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ex, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ex += 3 + 5 + 13 + 1

@@ -511,7 +511,7 @@ Public Class Form37
         gyy = 0
 
         For na = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, na) <= "z" Then '1文字目だけの処理（全角文字用）
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then '1文字目だけの処理（全角文字用）
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + gx, yy - 6+2)        '文字出力
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     gx = gx + 22

@@ -654,7 +654,7 @@ Public Class Form43
 
         For i As Integer = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then    'アルファベット
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then    'アルファベット
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + kazu6, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     kazu6 = kazu6 + 22
