@@ -331,7 +331,7 @@ Public Class Form11
                                 g.DrawString("2", fntt, Brushes.Black, pb + 4, yy - 12)
                                 pb = pb + 10
                             ElseIf bunshi.Substring(k5, 1) >= "a" And bunshi.Substring(k5, 1) <= "z" Then
-                                g.DrawString(bunshi.Substring(k5, 1), fntcc, Brushes.Black, pb, yy - 12 - 5)
+                                g.DrawString(bunshi.Substring(k5, 1), fntcc, Brushes.Black, pb, yy - 12 - 5 + 2)
                                 pb = pb + 14
                             Else
                                 g.DrawString(bunshi.Substring(k5, 1), fnt, Brushes.Black, pb, yy - 12)

@@ -365,7 +365,7 @@ Public Class Form12
                                 m1 = m1 + 10
                             Else
                                 If bunsi.Substring(k, 1) >= "a" And bunsi.Substring(k, 1) <= "z" Then 'アルファベット
-                                    g.DrawString(bunsi.Substring(k, 1), fonttype3, Brushes.Black, m1, yy - 12 - 5)
+                                    g.DrawString(bunsi.Substring(k, 1), fonttype3, Brushes.Black, m1, yy - 12 - 5 + 2)
                                 Else
                                     g.DrawString(bunsi.Substring(k, 1), fonttype1, Brushes.Black, m1, yy - 12)
                                 End If

@@ -491,7 +491,7 @@ Public Class Form13
                                                                                                             oldx += 10
                                                                                                         Else
                                                                                                             If mozi1.Substring(ii, 1) >= "a" And mozi1.Substring(ii, 1) <= "z" Then
-                                                                                                                g.DrawString(mozi1.Substring(ii, 1), fonttype3, Brushes.Black, oldx, yy - 12 - 5)
+                                                                                                                g.DrawString(mozi1.Substring(ii, 1), fonttype3, Brushes.Black, oldx, yy - 12 - 5 + 2)
                                                                                                             Else
                                                                                                                 g.DrawString(mozi1.Substring(ii, 1), fonttype1, Brushes.Black, oldx, yy - 12)
                                                                                                             End If

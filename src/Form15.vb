@@ -339,7 +339,7 @@ Public Class Form15
                             g.DrawString("2", fntt, Brushes.Black, ka1 + 4, yy - 12)
                             ka1 = ka1 + 10
                         ElseIf h1.Substring(j, 1) >= "a" And h1.Substring(j, 1) <= "z" Then
-                            g.DrawString(h1.Substring(j, 1), fntcc, Brushes.Black, ka1, yy - 12 - 5)
+                            g.DrawString(h1.Substring(j, 1), fntcc, Brushes.Black, ka1, yy - 12 - 5 + 2)
                             ka1 = ka1 + 14
                         Else
                             g.DrawString(h1.Substring(j, 1), fnt, Brushes.Black, ka1, yy - 12)

@@ -417,7 +417,7 @@ Public Class Form17
                                 g.DrawString("2", fonttype2, Brushes.Black, y + 4, yy - 12)
                                 y = y + 10
                             ElseIf st1.Substring(ii, 1) >= "a" And st1.Substring(ii, 1) <= "z" Then
-                                g.DrawString(st1.Substring(ii, 1), fonttype3, Brushes.Black, y, yy - 12 - 5)
+                                g.DrawString(st1.Substring(ii, 1), fonttype3, Brushes.Black, y, yy - 12 - 5 + 2)
                                 y = y + 14
                             Else
                                 g.DrawString(st1.Substring(ii, 1), fonttype1, Brushes.Black, y, yy - 12)

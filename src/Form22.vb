@@ -421,7 +421,7 @@ Public Class Form22
                                 xxx2 = xxx2 + 10
                             Else
                                 If a1.Substring(i, 1) >= "a" And a1.Substring(i, 1) <= "z" Then
-                                    g.DrawString(a1.Substring(i, 1), fonttype3, Brushes.Black, xxx2, yy - 12 - 5)
+                                    g.DrawString(a1.Substring(i, 1), fonttype3, Brushes.Black, xxx2, yy - 12 - 5 + 2)
                                 Else
                                     g.DrawString(a1.Substring(i, 1), fonttype1, Brushes.Black, xxx2, yy - 12)
                                 End If

@@ -490,7 +490,7 @@ ByVal su As Integer)
                                                                                                         xs += 10
                                                                                                     Else
                                                                                                         If ta1.Substring(pa, 1) >= "a" And ta1.Substring(pa, 1) <= "z" Then
-                                                                                                            g.DrawString(ta1.Substring(pa, 1), fonttype3, Brushes.Black, xs, yy - 12 - 5)
+                                                                                                            g.DrawString(ta1.Substring(pa, 1), fonttype3, Brushes.Black, xs, yy - 12 - 5 + 2)
                                                                                                         Else
                                                                                                             g.DrawString(ta1.Substring(pa, 1), fonttype1, Brushes.Black, xs, yy - 12)
                                                                                                         End If

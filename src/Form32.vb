@@ -439,7 +439,7 @@ Public Class Form32
                                 x2 = x2 + 10
                             Else
                                 If st1.Substring(i3, 1) >= "a" And st1.Substring(i3, 1) <= "z" Then
-                                    g.DrawString(st1.Substring(i3, 1), fonttype3, Brushes.Black, x2, yy - 12 - 5)
+                                    g.DrawString(st1.Substring(i3, 1), fonttype3, Brushes.Black, x2, yy - 12 - 5 + 2)
                                 Else
                                     g.DrawString(st1.Substring(i3, 1), fonttype1, Brushes.Black, x2, yy - 12)
                                 End If

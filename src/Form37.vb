@@ -392,7 +392,7 @@ Public Class Form37
                             g.DrawString("2", fonttype2, Brushes.Black, sqmovex + 4, yy - 12)        '2乗（小さい2)
                             sqmovex = sqmovex + 10
                         ElseIf mozi1.Substring(i, 1) >= "a" And mozi1.Substring(i, 1) <= "z" Then '1文字目だけの処理（全角文字用）
-                            g.DrawString(mozi1.Substring(i, 1), fonttype3, Brushes.Black, sqmovex, yy - 12 - 5)        '文字出力
+                            g.DrawString(mozi1.Substring(i, 1), fonttype3, Brushes.Black, sqmovex, yy - 12 - 5 + 2)        '文字出力
                             sqmovex = sqmovex + 14
                         Else
                             g.DrawString(mozi1.Substring(i, 1), fonttype1, Brushes.Black, sqmovex, yy - 12)        '文字出力

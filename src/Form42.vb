@@ -464,7 +464,7 @@ Public Class Form42
                             x1 = x1 + 10
                         Else
                             If yy1.Substring(i, 1) >= "a" And yy1.Substring(i, 1) <= "z" Then
-                                g.DrawString(yy1.Substring(i, 1), fonttype3, Brushes.Black, CSng(x1), CSng(yy - 12 - 5))
+                                g.DrawString(yy1.Substring(i, 1), fonttype3, Brushes.Black, CSng(x1), CSng(yy - 12 - 5 + 2))
                             Else
                                 g.DrawString(yy1.Substring(i, 1), fonttype1, Brushes.Black, CSng(x1), CSng(yy - 12))
                             End If

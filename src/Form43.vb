@@ -499,7 +499,7 @@ Public Class Form43
                                         kazu4 = kazu4 + 10
                                     Else
                                         If bun.Substring(j, 1) >= "a" And bun.Substring(j, 1) <= "z" Then
-                                            g.DrawString(bun.Substring(j, 1), fonttype3, Brushes.Black, kazu4, yy - 12 - 5)
+                                            g.DrawString(bun.Substring(j, 1), fonttype3, Brushes.Black, kazu4, yy - 12 - 5 + 2)
                                         Else
                                             g.DrawString(bun.Substring(j, 1), fonttype1, Brushes.Black, kazu4, yy - 12)
                                         End If

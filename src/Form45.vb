@@ -362,7 +362,7 @@ Public Class Form45
                                 Else
 
                                     If ue.Substring(iii, 1) >= "a" And ue.Substring(iii, 1) <= "z" Then
-                                        g.DrawString(ue.Substring(iii, 1), fntcc, Brushes.Black, shifth, yy - 12 - 5)
+                                        g.DrawString(ue.Substring(iii, 1), fntcc, Brushes.Black, shifth, yy - 12 - 5 + 2)
                                     Else
                                         g.DrawString(ue.Substring(iii, 1), fnt, Brushes.Black, shifth, yy - 12)
                                     End If

@@ -483,7 +483,7 @@ Public Class Form46
                                                                                                                 jx = jx + 10
                                                                                                             Else
                                                                                                                 If ss.Substring(u, 1) >= "a" And ss.Substring(u, 1) <= "z" Then
-                                                                                                                    g.DrawString(ss.Substring(u, 1), fonttype3, Brushes.Black, jx, yy - 12 - 5)
+                                                                                                                    g.DrawString(ss.Substring(u, 1), fonttype3, Brushes.Black, jx, yy - 12 - 5 + 2)
                                                                                                                     jx = jx + 14
                                                                                                                 Else
                                                                                                                     If ss.Substring(u, 1) = "ß" Then　'　分数　無理数の指数２

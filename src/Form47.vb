@@ -527,7 +527,7 @@ Public Class Form47
 
                                                                                                             Else
                                                                                                                 If (s1.Substring(j, 1) >= "a" And s1.Substring(j, 1) <= "z") Then
-                                                                                                                    g.DrawString(s1.Substring(j, 1), fonttype3, Brushes.Black, hh, yy - 12 - 5)
+                                                                                                                    g.DrawString(s1.Substring(j, 1), fonttype3, Brushes.Black, hh, yy - 12 - 5 + 2)
                                                                                                                 Else
                                                                                                                     g.DrawString(s1.Substring(j, 1), fonttype1, Brushes.Black, hh, yy - 12)
                                                                                                                 End If

@@ -413,7 +413,7 @@ Public Class Form52
                                 kkk = kkk + 10
 
                             ElseIf ko.Substring(j, 1) >= "a" And ko.Substring(j, 1) <= "z" Then
-                                g.DrawString(ko.Substring(j, 1), fonttype3, Brushes.Black, kkk, yy - 12 - 5)
+                                g.DrawString(ko.Substring(j, 1), fonttype3, Brushes.Black, kkk, yy - 12 - 5 + 2)
                                 kkk = kkk + 14
                             Else
                                 g.DrawString(ko.Substring(j, 1), fonttype1, Brushes.Black, kkk, yy - 12)

@@ -345,7 +345,7 @@ Public Class Form55
                                 g.DrawString("2", fntt, Brushes.Black, hx1 + 4, yy - 12)
                                 hx1 = hx1 + 10
                             ElseIf s2.Substring(j, 1) >= "a" And s2.Substring(j, 1) <= "z" Then
-                                g.DrawString(s2.Substring(j, 1), fntcc, Brushes.Black, hx1, yy - 12 - 5)
+                                g.DrawString(s2.Substring(j, 1), fntcc, Brushes.Black, hx1, yy - 12 - 5 + 2)
                                 hx1 = hx1 + 14
                             Else
                                 g.DrawString(s2.Substring(j, 1), fnt, Brushes.Black, hx1, yy - 12)

@@ -473,7 +473,7 @@ Public Class Form57
                                 g.DrawString("2", fonttype2, Brushes.Black, CSng(xx3 + 4), CSng(yy - 12))
                                 xx3 = xx3 + 10
                             ElseIf xxstr.Substring(i, 1) >= "a" And xxstr.Substring(i, 1) <= "z" Then
-                                g.DrawString(xxstr.Substring(i, 1), fonttype3, Brushes.Black, CSng(xx3), CSng(yy - 12 - 5))
+                                g.DrawString(xxstr.Substring(i, 1), fonttype3, Brushes.Black, CSng(xx3), CSng(yy - 12 - 5 + 2))
                                 xx3 = xx3 + 14
                             ElseIf xxstr.Substring(i, 1) = "ß" Then
                                 g.DrawString("√", fonttype1, Brushes.Black, CSng(xx3), CSng(yy - 12))

@@ -527,7 +527,7 @@ Public Class Form62
                                                                                                                 sy1 = sy1 + 10
                                                                                                             Else
                                                                                                                 If suu4.Substring(i2, 1) >= "a" And suu4.Substring(i2, 1) <= "z" Then         '英字
-                                                                                                                    g.DrawString(suu4.Substring(i2, 1), fonttype3, Brushes.Black, sy1, yy - 12 - 5)
+                                                                                                                    g.DrawString(suu4.Substring(i2, 1), fonttype3, Brushes.Black, sy1, yy - 12 - 5 + 2)
                                                                                                                     sy1 = sy1 + 14
                                                                                                                 Else
                                                                                                                     If suu4.Substring(i2, 1) = "ß" Then

@@ -440,7 +440,7 @@ Public Class Form63
                                 g.DrawString("2", fonttype2, Brushes.Black, zp + 4, yy - 12)
                                 zp += 10
                             ElseIf nesu.Substring(i1, 1) >= "a" And nesu.Substring(i1, 1) <= "z" Then
-                                g.DrawString(nesu.Substring(i1, 1), fonttype3, Brushes.Black, zp, yy - 12 - 5)
+                                g.DrawString(nesu.Substring(i1, 1), fonttype3, Brushes.Black, zp, yy - 12 - 5 + 2)
                                 zp += 14
                             ElseIf nesu.Substring(i1, 1) = "ß" Then 'rooto de hikou
                                 g.DrawString("√", fonttype1, Brushes.Black, zp, yy - 12)

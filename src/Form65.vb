@@ -401,7 +401,7 @@ Public Class Form65
                                                                                             Else
 
                                                                                                 If str1.Substring(l, 1) >= "a" And str1.Substring(l, 1) <= "z" Then
-                                                                                                    g.DrawString(str1.Substring(l, 1), fntcc, Brushes.Black, mx2, yy - 12 - 5)
+                                                                                                    g.DrawString(str1.Substring(l, 1), fntcc, Brushes.Black, mx2, yy - 12 - 5 + 2)
                                                                                                 Else
                                                                                                     g.DrawString(str1.Substring(l, 1), fnt, Brushes.Black, mx2, yy - 12)
                                                                                                 End If
@@ -736,8 +736,6 @@ Public Class Form65
                                                                                             Else
 
                                                                                                 If str1.Substring(l, 1) >= "a" And str1.Substring(l, 1) <= "z" Then
-                                                                                                    ' In gyou23, lowercase letters in a long numerator
-                                                                                                    ' are drawn 2 px lower than in gyou2.
                                                                                                     g3.DrawString(str1.Substring(l, 1), fntcc, Brushes.Black, mx2, yy - 12 - 5 + 2)
                                                                                                 Else
                                                                                                     g3.DrawString(str1.Substring(l, 1), fnt, Brushes.Black, mx2, yy - 12)
