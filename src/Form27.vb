@@ -982,6 +982,7 @@ ByVal su As Integer)
         ' Problems 1 to 15 go in the left column and 16 to 30 in the right, each row 121 px apart.
         ' Example: row 1 is at y 81 with its answer line at 131, and row 15 is at y 1775 with its
         ' answer at 1825, inside the 1935 px page.
+        If monnum <> 10 Then
         For i = 1 To 30
             If i <= 15 Then
                 If i <= 9 Then
@@ -1001,8 +1002,9 @@ ByVal su As Integer)
                 Call gyou2(686, (81 + 40) * (i - 15) - 40 + 50, "    =" + monkotas(i), 35)
             End If
         Next
-        ' When monnum is 10, each problem is also drawn with its answer on its own row, on top of
-        ' what the loop above drew.
+        End If
+        ' When monnum is 10, each problem is drawn with its answer on its own row instead of the
+        ' two-line layout above.
         If monnum = 10 Then
             For i = 1 To 30
                 If i <= 15 Then

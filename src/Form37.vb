@@ -801,6 +801,7 @@ Public Class Form37
         gyou2(0, 0, CHR + ocha, 20)
         ' Two columns of 15 rows. Row i sits at 121*i - 40 (row 1 at 81, row 15 at 1775), with the
         ' answer 50 px below its problem.
+        If monnum <> 10 Then
         For i = 1 To 30
             If i <= 15 Then
                 ' Two-digit numbers start 14 px further left (36 instead of 50), one half-width
@@ -819,8 +820,9 @@ Public Class Form37
                 gyou2(686, 121 * (i - 15) - 40 + 50, "    =" + monkotas(i), 35)
             End If
         Next
-        ' When monnum is 10, every problem is drawn again with its answer on the same line, over
-        ' the two-line layout already on img, which is not cleared first.
+        End If
+        ' When monnum is 10, every problem is drawn with its answer on the same line instead of
+        ' the two-line layout above.
         If monnum = 10 Then
             For i = 1 To 30
                 If i <= 15 Then

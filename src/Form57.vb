@@ -934,6 +934,7 @@ Public Class Form57
         ' There are two columns of 15 rows, 121 px apart. Row n's problem is at 121n-40 and its
         ' answer 50 px below. For example, n = 15 puts the answer at y = 1825, inside the 1935 px
         ' sheet.
+        If monnum <> 10 Then
         For n As Integer = 1 To 30
             If n <= 15 Then
                 ' Rows 10 to 15 start 14 px further left, one half-width character, so the text
@@ -952,6 +953,7 @@ Public Class Form57
                 gyou2(686, 121 * (n - 15) - 40 + 50, "    =" & monkotas(n), 35)
             End If
         Next
+        End If
 
         ' With monnum = 10, each problem and its answer are drawn together on one line at the
         ' problem's position.
