@@ -626,6 +626,8 @@ Public Class Form13
             End If
             st = st.Remove(0, 1)
         Next
+        u.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>
@@ -951,6 +953,8 @@ Public Class Form13
             End If
             st = st.Remove(0, 1)
         Next
+        u.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>

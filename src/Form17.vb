@@ -810,6 +810,8 @@ Public Class Form17
             st = st.Remove(0, 1)
 
         Next
+        gg.Dispose()
+        imgg.Dispose()
 
 
     End Sub

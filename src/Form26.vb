@@ -639,6 +639,7 @@ Public Class Form26
             st = st.Remove(0, 1)
 
         Next
+        g5.Dispose() : img5.Dispose()
 
     End Sub
     ''' <summary>
@@ -937,6 +938,7 @@ Public Class Form26
             st = st.Remove(0, 1)
 
         Next
+        g5.Dispose() : img5.Dispose()
 
     End Sub
     ''' <summary>

@@ -931,6 +931,8 @@ ByVal su As Integer)
             End If
             st = st.Remove(0, 1)
         Next p
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Copies what is shown, which is the 610×908 canvas, not the 1300×1935 page used for printing.

@@ -422,6 +422,8 @@ Public Class Form31
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
     ''' <summary>
     ''' This is the same markup renderer as gyou2, but it draws onto the answer image g3. It has no
@@ -682,6 +684,8 @@ Public Class Form31
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
     ''' <summary>
     ''' Builds n/√a with a in {2,3,5,6,7} and n in 1..9. The answer is n√a/a, with n and a reduced

@@ -850,6 +850,8 @@ Public Class Form32
 
             st = st.Remove(0, 1)
         Next
+        gc.Dispose()
+        imgc.Dispose()
     End Sub
 
     Private Sub PictureBox1_MouseClick(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseClick

@@ -490,6 +490,8 @@ Public Class Form37
             End If
             st = st.Remove(0, 1)
         Next
+        gx2.Dispose()
+        imag.Dispose()
 
     End Sub
     ''' <summary>
@@ -753,6 +755,8 @@ Public Class Form37
             End If
             st = st.Remove(0, 1)
         Next
+        gx2.Dispose()
+        imag.Dispose()
 
     End Sub
     Private Sub PictureBox1_MouseClick(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseClick

@@ -422,6 +422,8 @@ Public Class Form41
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
     ''' <summary>
     ''' This is the same markup renderer as gyou2, but it draws onto the answer image g3. It has no
@@ -682,6 +684,8 @@ Public Class Form41
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
     ''' <summary>
     ''' Builds a√n ± b√n, n in {2,3,5,6,7,10,11}, a and b in 1..9; the answer is (a ± b)√n. A

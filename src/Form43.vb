@@ -617,6 +617,8 @@ Public Class Form43
             ' Remove never meets an empty string.
             st = st.Remove(0, 1)
         Next
+        g5.Dispose()
+        img5.Dispose()
 
     End Sub
 
@@ -942,6 +944,8 @@ Public Class Form43
 
             st = st.Remove(0, 1)
         Next
+        g5.Dispose()
+        img5.Dispose()
 
     End Sub
 

@@ -1043,6 +1043,8 @@ Public Class Form47
             End If
             st = st.Remove(0, 1)
         Next
+        grroot.Dispose()
+        imgroot.Dispose()
     End Sub
 
 

@@ -422,6 +422,8 @@ Public Class Form51
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
     ''' <summary>
     ''' This is the same markup renderer as gyou2, but it draws onto the answer image g3. It has no
@@ -682,6 +684,8 @@ Public Class Form51
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
     ''' <summary>
     ''' Builds one problem (√a ± √b) × 1/√c into dai and its simplified answer into kota. Each term

@@ -529,6 +529,8 @@ Public Class Form52
             ' closing marker.
             st = st.Remove(0, 1)
         Next
+        g5.Dispose()
+        gg.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout as gyou2, but drawn on img3 through g3. It has no "Þ", "Ý" or "¶" markers. Its
@@ -821,6 +823,8 @@ Public Class Form52
             End If
             st = st.Remove(0, 1)
         Next
+        g5.Dispose()
+        gg.Dispose()
     End Sub
 
     Private Sub PictureBox1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseClick

@@ -587,6 +587,8 @@ Public Class Form57
             End If
             st = st.Remove(0, 1)
         Next
+        dg.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same markers and wrap rules as gyou2 but draws on g3 (img3). Þ, Ý, ¶, ß and á are
@@ -875,6 +877,8 @@ Public Class Form57
             End If
             st = st.Remove(0, 1)
         Next
+        dg.Dispose()
+        img.Dispose()
 
     End Sub
 

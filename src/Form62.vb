@@ -1023,6 +1023,8 @@ Public Class Form62
             End If
             st = st.Remove(0, 1)
         Next
+        g2.Dispose()
+        img2.Dispose()
 
     End Sub
     ''' <summary>
