@@ -325,6 +325,7 @@ Public Class Form26
                                                                                     LL = st.IndexOf("#") : ss2 = Strings.Left(st, LL)
                                                                                     st = st.Remove(0, LL) + "                    　 "
                                                                                     W += 2
+                                                                                    sds = 0
                                                                                     ' A numerator of exactly "0" is drawn as a plain 0
                                                                                     ' with no bar. A denominator of exactly "1" shows
                                                                                     ' the numerator alone. So "#0/5#" shows 0 and

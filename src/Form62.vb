@@ -166,8 +166,7 @@ Public Class Form62
 
         suu2 = 0
         suu3 = 0
-        ' sukima3 is zeroed only here, once per call. Every ß or á earlier in the same string
-        ' therefore widens each later fraction bar and pen advance by 5 px.
+        ' sukima3 is zeroed here and again at each fraction.
         sukima3 = 0
         Dim sx1 As Integer
         Dim sy1 As Integer
@@ -367,6 +366,7 @@ Public Class Form62
                                                                                     ' Every fraction, stacked or not, starts 2 px after
                                                                                     ' the preceding text.
                                                                                     suu2 = suu2 + 2
+                                                                                    sukima3 = 0
                                                                                     If suu4 = "0" Then
                                                                                         g.DrawString("0", fonttype1, Brushes.Black, xx + suu2, yy)
                                                                                         suu2 = suu2 + 15

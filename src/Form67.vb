@@ -341,6 +341,7 @@ Public Class Form67
                     st = st.Remove(0, mody) + "                    　 "
 
                     xx1 = xx1 + 2
+                    mary = 0
 
                     If xxstr = "0" Then
                         g.DrawString("0", fonttype1, Brushes.Black, CSng(xx + xx1), CSng(yy))
@@ -390,8 +391,7 @@ Public Class Form67
                                 xx3 = xx3 + 3 + 14
                                 rooto = rooto + 3
                                 ' mary adds 5 px per ß/á root to the bar length and to the
-                                ' advance. It is zeroed once per call, so roots in earlier
-                                ' fractions also widen later ones.
+                                ' advance. It is zeroed at each fraction.
                                 mary = mary + 5
                             ElseIf xxstr.Substring(i, 1) = "á" Then
                                 g.DrawString("√", fonttype1, Brushes.Black, CSng(xx3 + xx2), CSng(yy - 12))
