@@ -561,7 +561,7 @@ Public Class Form11
                     kk = 0
                     For k5 = 0 To bunshi.Length - 1
                         If bunshi.Substring(k5, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, pb, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, pb + oox, yy - 12)
                             tk = pb + 15 + 5
                             pb = pb + 15 + 2
                             ppp = 6

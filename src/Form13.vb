@@ -798,7 +798,7 @@ Public Class Form13
                                                                                 zb = 0
                                                                                 For ii = 0 To mozi1.Length - 1 Step 1
                                                                                     If mozi1.Substring(ii, 1) = "√" Then
-                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, oldx, yy - 12)
+                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, oldx + pros, yy - 12)
                                                                                         zu = oldx + 15 + 5
                                                                                         oldx += 15 + 2
                                                                                         kari = 6

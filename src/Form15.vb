@@ -275,7 +275,7 @@ Public Class Form15
                         ' an extra shift of the bottom. l1 marks where the overline starts, 20 px
                         ' after the √ position.
                         If h1.Substring(j, 1) = "√" Then     '分母に√がある場合、ガイドラインの設定
-                            g.DrawString("√", fnt, Brushes.Black, ka1, yy - 12)
+                            g.DrawString("√", fnt, Brushes.Black, ka1 + ka, yy - 12)
                             l1 = ka1 + 15 + 5
                             ka1 = ka1 + 15 + 2   '√の幅にしたい
                             ka2 = 6
@@ -565,7 +565,7 @@ Public Class Form15
                     l2 = 0
                     For j As Integer = 0 To h1.Length - 1
                         If h1.Substring(j, 1) = "√" Then     '分母に√がある場合、ガイドラインの設定
-                            g3.DrawString("√", fnt, Brushes.Black, ka1, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, ka1 + ka, yy - 12)
                             l1 = ka1 + 15 + 5
                             ka1 = ka1 + 15 + 2   '√の幅にしたい
                             ka2 = 6

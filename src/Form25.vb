@@ -236,7 +236,7 @@ Public Class Form25
                         xx4 = 0
                         For i = 0 To bunsu.Length - 1
                             If bunsu.Substring(i, 1) = "√" Then
-                                g.DrawString("√", fnt, Brushes.Black, xx1, yy - 12)
+                                g.DrawString("√", fnt, Brushes.Black, xx1 + kkanben, yy - 12)
                                 xx2 = xx1 + 15 + 5
                                 xx1 = xx1 + 15 + 2
                                 ruto = 6
@@ -518,7 +518,7 @@ Public Class Form25
                         xx4 = 0
                         For i = 0 To bunsu.Length - 1
                             If bunsu.Substring(i, 1) = "√" Then
-                                g3.DrawString("√", fnt, Brushes.Black, xx1, yy - 12)
+                                g3.DrawString("√", fnt, Brushes.Black, xx1 + kkanben, yy - 12)
                                 xx2 = xx1 + 15 + 5
                                 xx1 = xx1 + 15 + 2
                                 ruto = 6

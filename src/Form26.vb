@@ -800,7 +800,7 @@ Public Class Form26
                                                                                     Dim jd As Integer = 0 : Dim jxx As Integer = 0 : Dim jxxx As Integer = 0 : ks2 = 0
                                                                                     For u As Integer = 0 To ss.Length - 1
                                                                                         If ss.Substring(u, 1) = "√" Then  '　分数　ルート　√1/2
-                                                                                            g3.DrawString("√", fonttype1, Brushes.Black, jx, yy - 12)
+                                                                                            g3.DrawString("√", fonttype1, Brushes.Black, jx + ks, yy - 12)
                                                                                             jxx = jx + 15 + 5 : jx = jx + 15 + 2 : jd = 6 : ks2 = 2
                                                                                         Else
                                                                                             If ss.Substring(u, 1) = "Æ" Then  '　分数　±　複合数字の型は＋−

@@ -781,7 +781,7 @@ ByVal su As Integer)
                                                                                 ox = 0
                                                                                 For pa As Integer = 0 To ta1.Length - 1           'indexが小さい方を基準とする　
                                                                                     If ta1.Substring(pa, 1) = "√" Then
-                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, xs, yy - 12)
+                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, xs + sx, yy - 12)
                                                                                         s = xs + 15 + 5
                                                                                         xs += 15 + 2
                                                                                         k = 6

@@ -320,7 +320,7 @@ Public Class Form35
                             ' begins, wk1 = 6 marks it and widens the fraction, and wk4 = 2 moves
                             ' the denominator right.
                             If ue.Substring(w1, 1) = "√" Then
-                                g.DrawString("√", fnt, Brushes.Black, y2, yy - 12)
+                                g.DrawString("√", fnt, Brushes.Black, y2 + def3, yy - 12)
                                 wk2 = y2 + 15 + 5
                                 y2 = y2 + 15 + 2
                                 wk1 = 6
@@ -654,7 +654,7 @@ Public Class Form35
                         wk5 = 0
                         For w1 = 0 To ue.Length - 1 Step 1
                             If ue.Substring(w1, 1) = "√" Then
-                                g3.DrawString("√", fnt, Brushes.Black, y2, yy - 12)
+                                g3.DrawString("√", fnt, Brushes.Black, y2 + def3, yy - 12)
                                 wk2 = y2 + 15 + 5
                                 y2 = y2 + 15 + 2
                                 wk1 = 6

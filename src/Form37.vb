@@ -637,7 +637,7 @@ Public Class Form37
                     sqpos4 = 0
                     For i = 0 To mozi1.Length - 1
                         If mozi1.Substring(i, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, sqmovex, yy - 12)        '文字出力
+                            g3.DrawString("√", fonttype1, Brushes.Black, sqmovex + movex, yy - 12)        '文字出力
                             sqpos2 = sqmovex + 15 + 5
                             sqmovex = sqmovex + 15 + 2
                             na2 = 6

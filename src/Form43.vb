@@ -792,7 +792,7 @@ Public Class Form43
                         kazu15 = 0
                         For j As Integer = 0 To bun.Length - 1
                             If bun.Substring(j, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, kazu4, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, kazu4 + kazu14, yy - 12)
                                 kazu21 = kazu4 + 15 + 5
                                 kazu4 = kazu4 + 15 + 2
                                 kazu8 = 6

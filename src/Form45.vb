@@ -289,7 +289,7 @@ Public Class Form45
                                 ' It also widens the bar (shitayokohaba) and shifts the
                                 ' denominator (shitatatehaba) to make room.
                                 If ue.Substring(iii, 1) = "√" Then
-                                    g.DrawString("√", fnt, Brushes.Black, shifth, yy - 12)
+                                    g.DrawString("√", fnt, Brushes.Black, shifth + shiftyoko, yy - 12)
                                     zan1 = shifth + 15 + 5
                                     shifth = shifth + 15 + 2
                                     shitayokohaba = 6
@@ -597,7 +597,7 @@ Public Class Form45
 
                             For iii = 0 To ue.Length - 1
                                 If ue.Substring(iii, 1) = "√" Then
-                                    g3.DrawString("√", fnt, Brushes.Black, shifth, yy - 12)
+                                    g3.DrawString("√", fnt, Brushes.Black, shifth + shiftyoko, yy - 12)
                                     zan1 = shifth + 15 + 5
                                     shifth = shifth + 15 + 2
                                     shitayokohaba = 6

@@ -862,7 +862,7 @@ Public Class Form47
 
                                                                                         If s1.Substring(j, 1) = "√" Then
 
-                                                                                            g3.DrawString("√", fonttype1, Brushes.Black, hh, yy - 12)
+                                                                                            g3.DrawString("√", fonttype1, Brushes.Black, hh + h, yy - 12)
                                                                                             r1i = hh + 15 + 5
                                                                                             hh = hh + 15 + 2
                                                                                             rt = 6

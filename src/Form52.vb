@@ -686,7 +686,7 @@ Public Class Form52
 
                         For j = 0 To ko.Length - 1
                             If ko.Substring(j, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, kkk, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, kkk + kk, yy - 12)
                                 ma_suu_saigo2 = kkk + 15 + 5
                                 kkk = kkk + 15 + 2
                                 k = 6

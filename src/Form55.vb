@@ -280,7 +280,7 @@ Public Class Form55
                         sl = 0
                         For j = 0 To s2.Length - 1
                             If s2.Substring(j, 1) = "√" Then
-                                g.DrawString("√", fnt, Brushes.Black, hx1, yy - 12)
+                                g.DrawString("√", fnt, Brushes.Black, hx1 + hd, yy - 12)
                                 a1 = hx1 + 15 + 5
                                 hx1 = hx1 + 15 + 2
                                 a2 = 6
@@ -566,7 +566,7 @@ Public Class Form55
                         sl = 0
                         For j = 0 To s2.Length - 1
                             If s2.Substring(j, 1) = "√" Then
-                                g3.DrawString("√", fnt, Brushes.Black, hx1, yy - 12)
+                                g3.DrawString("√", fnt, Brushes.Black, hx1 + hd, yy - 12)
                                 a1 = hx1 + 15 + 5
                                 hx1 = hx1 + 15 + 2
                                 a2 = 6

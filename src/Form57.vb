@@ -752,7 +752,7 @@ Public Class Form57
                     pmx = 0
                     For i As Integer = 0 To xxstr.Length - 1
                         If xxstr.Substring(i, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, CSng(xx3), CSng(yy - 12))
+                            g3.DrawString("√", fonttype1, Brushes.Black, CSng(xx3 + xx2), CSng(yy - 12))
                             rootx = xx3 + 15 + 5
                             xx3 = xx3 + 15 + 2
                             xx4 = 6

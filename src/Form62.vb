@@ -868,7 +868,7 @@ Public Class Form62
                                                                                     sukima4c = 0
                                                                                     For i2 = 0 To suu4.Length - 1
                                                                                         If suu4.Substring(i2, 1) = "√" Then
-                                                                                            g3.DrawString("√", fonttype1, Brushes.Black, sy1, yy - 12)
+                                                                                            g3.DrawString("√", fonttype1, Brushes.Black, sy1 + sukima4, yy - 12)
                                                                                             sukima4b = sy1 + 15 + 5
                                                                                             sy1 = sy1 + 15 + 2
                                                                                             sk2 = 6

@@ -318,7 +318,7 @@ Public Class Form65
                                                                                     ' branch for numerators at least as long as the
                                                                                     ' denominator draws this overline.
                                                                                     If str1.Substring(l, 1) = "√" Then
-                                                                                        g.DrawString("√", fnt, Brushes.Black, mx2, yy - 12)
+                                                                                        g.DrawString("√", fnt, Brushes.Black, mx2 + mx1, yy - 12)
                                                                                         tx = mx2 + 15 + 5
                                                                                         mx2 = mx2 + 15 + 2
                                                                                         f = 6
@@ -661,7 +661,7 @@ Public Class Form65
                                                                                 k = 0
                                                                                 For l = 0 To str1.Length - 1
                                                                                     If str1.Substring(l, 1) = "√" Then
-                                                                                        g3.DrawString("√", fnt, Brushes.Black, mx2, yy - 12)
+                                                                                        g3.DrawString("√", fnt, Brushes.Black, mx2 + mx1, yy - 12)
                                                                                         tx = mx2 + 15 + 5
                                                                                         mx2 = mx2 + 15 + 2
                                                                                         f = 6
