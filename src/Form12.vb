@@ -486,6 +486,8 @@ Public Class Form12
         Const pg14 As Integer = 14
         Dim img33 As Bitmap = New Bitmap(50, 100)
         Dim g33 As Graphics = Graphics.FromImage(img33)
+        Dim t As Integer
+        Dim d As Integer
         yy = pg12 + yy
         Dim len1 As Integer = 0
         Dim syou As Integer = 0
@@ -628,6 +630,8 @@ Public Class Form12
                                 m1 = m1 + 15 + 2
                                 m2 = 6
                                 pp = 2
+                                t = m1
+                                d = bunsi.Length - bunsi.IndexOf("√")
                             ElseIf bunsi.Substring(k, 1) = "Æ" Then '±
                                 g3.DrawString("+", fonttype1, Brushes.Black, m1 + plas, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, m1 + plas, yy - 4)
@@ -651,6 +655,9 @@ Public Class Form12
                                 End If
                             End If
                         Next
+                        If 0 <= bunsi.IndexOf("√") Then
+                            g3.DrawLine(pen1b, t + plas, yy - 11, t + plas + 15 * d - 7, yy - 11)
+                        End If
                         For k = 0 To bunbo.Length - 1
                             If bunbo.Substring(k, 1) >= "a" And bunbo.Substring(k, 1) <= "z" Then 'アルファベット
                                 g3.DrawString(bunbo.Substring(k, 1), fonttype3, Brushes.Black, xx + len1 + 5 + 15 * k, 23 + yy - 12 - 5 + 2)

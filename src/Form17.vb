@@ -541,6 +541,7 @@ Public Class Form17
         Dim st1, st2 As String
         Dim imgg As New Bitmap(50, 100)
         Dim gg As Graphics = Graphics.FromImage(imgg)
+        Dim u, so As Integer
 
         dd = 40
         yy = 12 + yy
@@ -685,6 +686,8 @@ Public Class Form17
                                 y = y + 15 + 2
                                 k = 6
                                 r1s = 2
+                                u = y
+                                so = st1.Length - st1.IndexOf("√")
                             ElseIf st1.Substring(ii, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, y + kl, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, y + kl, yy - 4)
@@ -705,6 +708,9 @@ Public Class Form17
                                 End If
                             End If
                         Next
+                        If st1.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, u + kl, yy - 11, u + kl + 15 * so - 7, yy - 11)
+                        End If
 
                         For ii = 0 To st2.Length - 1
                             If st2.Substring(ii, 1) >= "a" And st2.Substring(ii, 1) <= "z" Then

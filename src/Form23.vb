@@ -644,7 +644,7 @@ Public Class Form23
         'su:半角文字数
         Dim ex, kaisuu, hanl, kaigyou, pp, qq As Integer
         Dim mozi1, mozi2, spa As String
-        Dim oldx, tate, kari, zu, zb, ze, pros As Integer
+        Dim oldx, tate, kari, zu, zb, ze, pros, ex0, ex1 As Integer
         tate = 40
         yy = 12 + yy
         ex = 0
@@ -803,6 +803,8 @@ Public Class Form23
                                                                                         oldx += 15 + 2
                                                                                         kari = 6
                                                                                         qq = 2
+                                                                                        ex0 = oldx
+                                                                                        ex1 = mozi1.Length - mozi1.IndexOf("√")
                                                                                     Else
                                                                                         If mozi1.Substring(ii, 1) = "Æ" Then
                                                                                             g3.DrawString("+", fonttype1, Brushes.Black, oldx + pros, yy - 14)
@@ -829,6 +831,9 @@ Public Class Form23
                                                                                         End If
                                                                                     End If
                                                                                 Next
+                                                                                If mozi1.IndexOf("√") >= 0 Then
+                                                                                    g3.DrawLine(pen1b, ex0 + pros, yy - 11, ex0 + pros + 15 * ex1 - 7, yy - 11)
+                                                                                End If
                                                                                 For ii = 0 To mozi2.Length - 1 Step 1
                                                                                     If mozi2.Substring(ii, 1) >= "a" And mozi2.Substring(ii, 1) <= "z" Then
                                                                                         g3.DrawString(mozi2.Substring(ii, 1), fonttype3, Brushes.Black, xx + ex + 5 + 15 * ii, 23 + yy - 12 - 5 + 2)

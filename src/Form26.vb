@@ -658,7 +658,7 @@ Public Class Form26
         takasa = 40
         yy = 12 + yy
         W = 0 : Lsu = 0
-        Dim jx As Integer : Dim ks2 As Integer
+        Dim jx As Integer : Dim jx2 As Integer : Dim ks2 As Integer
         For i As Integer = 1 To st.Length
             If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + W, yy - 6 + 2)
@@ -795,13 +795,13 @@ Public Class Form26
                                                                             Else
                                                                                 '上と下で文字数の異なる場合
                                                                                 If ss.ToString.Length < ss2.ToString.Length Then
-                                                                                    ks = (ss2.ToString.Length - ss.ToString.Length) * 7
+                                                                                    Dim rootsu As Integer : ks = (ss2.ToString.Length - ss.ToString.Length) * 7
                                                                                     jx = xx + W + 5
                                                                                     Dim jd As Integer = 0 : Dim jxx As Integer = 0 : Dim jxxx As Integer = 0 : ks2 = 0
                                                                                     For u As Integer = 0 To ss.Length - 1
                                                                                         If ss.Substring(u, 1) = "√" Then  '　分数　ルート　√1/2
                                                                                             g3.DrawString("√", fonttype1, Brushes.Black, jx + ks, yy - 12)
-                                                                                            jxx = jx + 15 + 5 : jx = jx + 15 + 2 : jd = 6 : ks2 = 2
+                                                                                            jxx = jx + 15 + 5 : jx = jx + 15 + 2 : jd = 6 : ks2 = 2 : jx2 = jx : rootsu = ss.Length - ss.IndexOf("√")
                                                                                         Else
                                                                                             If ss.Substring(u, 1) = "Æ" Then  '　分数　±　複合数字の型は＋−
                                                                                                 g3.DrawString("+", fonttype1, Brushes.Black, jx + ks, yy - 12 - 2)
@@ -827,6 +827,9 @@ Public Class Form26
                                                                                             End If
                                                                                         End If
                                                                                     Next
+                                                                                    If (ss.IndexOf("√")) >= 0 Then
+                                                                                        g3.DrawLine(pen1b, jx2 + ks, yy - 11, jx2 + ks + (15 * rootsu) - 7, yy - 11)
+                                                                                    End If
                                                                                     '下の数字
                                                                                     For i2 As Integer = 0 To ss2.Length - 1
                                                                                         If ss2.Substring(i2, 1) >= "a" And ss2.Substring(i2, 1) <= "z" Then

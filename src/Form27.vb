@@ -636,6 +636,7 @@ ByVal su As Integer)
         Dim img4 As Bitmap = New Bitmap(50, 100)
         Dim g4 As Graphics = Graphics.FromImage(img4)
         Dim xs As Integer
+        Dim rootx, ysx As Integer
 
         ix = 40
         yy = 12 + yy
@@ -786,6 +787,8 @@ ByVal su As Integer)
                                                                                         xs += 15 + 2
                                                                                         k = 6
                                                                                         ox = 2
+                                                                                        rootx = xs
+                                                                                        ysx = ta1.Length - ta1.IndexOf("√")
                                                                                     Else
                                                                                         If ta1.Substring(pa, 1) = "Æ" Then
                                                                                             g3.DrawString("+", fonttype1, Brushes.Black, xs + sx, yy - 14)
@@ -813,6 +816,9 @@ ByVal su As Integer)
                                                                                         End If
                                                                                     End If
                                                                                 Next
+                                                                                If ta1.IndexOf("√") >= 0 Then
+                                                                                    g3.DrawLine(pen1b, rootx + sx, yy - 11, rootx + sx + 15 * ysx - 7, yy - 11)
+                                                                                End If
 
                                                                                 ' Denominator without the sx shift: the numerator
                                                                                 ' was centred over it above.

@@ -573,6 +573,8 @@ Public Class Form32
         Dim imgc As New Bitmap(50, 100)
         Dim gc As Graphics = Graphics.FromImage(imgc)
         Dim ruiko As Integer
+        Dim kaisi As Integer
+        Dim owari As Integer
 
         d = 40
         yy = 12 + yy
@@ -716,6 +718,8 @@ Public Class Form32
                                 hx = 6
                                 space1 = 2
 
+                                kaisi = x2
+                                owari = st1.Length - st1.IndexOf("√")
                             ElseIf st1.Substring(i3, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, x2 + mozi2, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, x2 + mozi2, yy - 4)
@@ -738,6 +742,9 @@ Public Class Form32
                                 End If
                             End If
                         Next
+                        If st1.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, kaisi + mozi2, yy - 11, kaisi + mozi2 + 15 * owari - 7, yy - 11)
+                        End If
 
                         For i3 = 0 To st2.Length - 1
                             If st2.Substring(i3, 1) >= "a" And st2.Substring(i3, 1) <= "z" Then

@@ -642,6 +642,8 @@ Public Class Form37
                             sqmovex = sqmovex + 15 + 2
                             na2 = 6
                             sqpos4 = 2
+                            sq = sqmovex
+                            sq2 = mozi1.Length - mozi1.IndexOf("√")
                         ElseIf mozi1.Substring(i, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, sqmovex + movex, yy - 14)        '文字出力
                             g3.DrawString("-", fonttype1, Brushes.Black, sqmovex + movex, yy - 4)        '文字出力
@@ -662,6 +664,9 @@ Public Class Form37
                             End If
                         End If
                     Next
+                    If mozi1.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, sq + movex, yy - 11, sq + movex + 15 * sq2 - 7, yy - 11)
+                    End If
                     For i = 0 To mozi2.Length - 1
                         If mozi2.Substring(i, 1) >= "a" And mozi2.Substring(i, 1) <= "z" Then '1文字目だけの処理（全角文字用）
                             g3.DrawString(mozi2.Substring(i, 1), fonttype3, Brushes.Black, xx + gx + 5 + 15 * i, 23 + yy - 12-5+2)        '文字出力

@@ -433,6 +433,7 @@ Public Class Form41
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         Dim ppp, oox, oo, o, k As Integer, bunshi As String, aa As String, tk As Integer, tkk As Integer, pb As Integer, j As Integer, h As Integer, bunbo As String, c As String
         Dim k1 As Integer, k2 As Integer, k3 As Integer, k4 As Integer, k5 As Integer, pp As Integer, kk As Integer, kkk As Integer, imgk As New Bitmap(50, 100), gk As Graphics = Graphics.FromImage(imgk)
+        Dim zzx As Integer, zz As Integer
         h = 40
         yy = 12 + yy
         o = 0
@@ -566,6 +567,8 @@ Public Class Form41
                             pb = pb + 15 + 2
                             ppp = 6
                             tkk = 2
+                            zzx = pb
+                            zz = bunshi.Length - bunshi.IndexOf("√")
                         ElseIf bunshi.Substring(k5, 1) = "Æ" Then '±
                             g3.DrawString("+", fnt, Brushes.Black, pb + oox, yy - 14) ' +
                             g3.DrawString("-", fnt, Brushes.Black, pb + oox, yy - 4) ' -
@@ -586,6 +589,9 @@ Public Class Form41
                             End If
                         End If
                     Next
+                    If bunshi.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, zzx + oox, yy - 11, zzx + oox + 15 * zz - 7, yy - 11)
+                    End If
                     For k5 = 0 To bunbo.Length - 1
                         If bunbo.Substring(k5, 1) >= "a" And bunbo.Substring(k5, 1) <= "z" Then
                             g3.DrawString(bunbo.Substring(k5, 1), fntcc, Brushes.Black, xx + o + 5 + 15 * k5, 23 + yy - 12 - 5 + 2)

@@ -599,6 +599,8 @@ Public Class Form42
         Dim z1 As Integer
         Dim z2 As Integer
         Dim za2 As Integer
+        Dim w1 As Integer
+        Dim w2 As Integer
 
         yoko2 = 40
         yy = 12 + yy
@@ -756,6 +758,8 @@ Public Class Form42
                             x1 = x1 + 15 + 2
                             zzz = 6
                             za2 = 2
+                            w1 = x1
+                            w2 = yy1.Length - yy1.IndexOf("√")
                         ElseIf yy1.Substring(i, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, CSng(x1 + y1), CSng(yy - 14))
                             g3.DrawString("-", fonttype1, Brushes.Black, CSng(x1 + y1), CSng(yy - 4))
@@ -779,6 +783,9 @@ Public Class Form42
                             End If
                         End If
                     Next
+                    If yy1.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, w1 + y1, yy - 11, w1 + y1 + 15 * w2 - 7, yy - 11)
+                    End If
                     For ii2 As Integer = 0 To yy2.Length - 1
                         If yy2.Substring(ii2, 1) >= "a" And yy2.Substring(ii2, 1) <= "z" Then
                             g3.DrawString(yy2.Substring(ii2, 1), fonttype3, Brushes.Black, CSng(xx + x + 5 + 15 * ii2), CSng(23 + yy - 12 - 5 + 2))

@@ -646,6 +646,8 @@ Public Class Form43
         Dim bunv As String
         Dim img5 As New Bitmap(50, 100)
         Dim g5 As Graphics = Graphics.FromImage(img5)
+        Dim xx2 As Integer
+        Dim kazu24 As Integer
 
 
         kazu5 = 40
@@ -797,6 +799,8 @@ Public Class Form43
                                 kazu4 = kazu4 + 15 + 2
                                 kazu8 = 6
                                 kazu23 = 2
+                                xx2 = kazu4
+                                kazu24 = bun.Length - bun.IndexOf("√")
                             Else
                                 If bun.Substring(j, 1) = "Æ" Then
                                     g3.DrawString("+", fonttype1, Brushes.Black, kazu4 + kazu14, yy - 14)
@@ -822,6 +826,9 @@ Public Class Form43
                                 End If
                             End If
                         Next
+                        If bun.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, xx2 + kazu14, yy - 11, xx2 + kazu14 + (15 * kazu24) - 7, yy - 11)
+                        End If
 
                         For j As Integer = 0 To bunn.Length - 1
                             If bunn.Substring(j, 1) >= "a" And bunn.Substring(j, 1) <= "z" Then

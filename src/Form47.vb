@@ -687,6 +687,7 @@ Public Class Form47
         Dim moji1, moji2, s1, s2 As String
         Dim imgroot As New Bitmap(50, 100)
         Dim grroot As Graphics = Graphics.FromImage(imgroot)
+        Dim x1i, s2u2 As Integer
         ss = 40
         yy = 12 + yy
         sus = 0
@@ -868,6 +869,8 @@ Public Class Form47
                                                                                             rt = 6
                                                                                             s1u2 = 2
 
+                                                                                            x1i = hh
+                                                                                            s2u2 = s1.Length - s1.IndexOf("√")
                                                                                         Else
                                                                                             If s1.Substring(j, 1) = "Æ" Then
                                                                                                 g3.DrawString("+", fonttype1, Brushes.Black, hh + h, yy - 14)
@@ -896,6 +899,9 @@ Public Class Form47
                                                                                         End If
 
                                                                                     Next
+                                                                                    If s1.IndexOf("√") >= 0 Then
+                                                                                        g3.DrawLine(pen1b, x1i + h, yy - 11, x1i + h + 15 * s2u2 - 7, yy - 11)
+                                                                                    End If
 
                                                                                     For j As Integer = 0 To s2.Length - 1
 

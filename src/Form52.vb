@@ -684,6 +684,8 @@ Public Class Form52
                         Dim kaifuk2 As Integer = 0
                         Dim saigoya_go As Integer = 0
 
+                        Dim saigoya_x As Integer
+                        Dim saigoya_suu As Integer
                         For j = 0 To ko.Length - 1
                             If ko.Substring(j, 1) = "√" Then
                                 g3.DrawString("√", fonttype1, Brushes.Black, kkk + kk, yy - 12)
@@ -692,6 +694,8 @@ Public Class Form52
                                 k = 6
                                 kaifuk2 = 2
 
+                                saigoya_x = kkk
+                                saigoya_suu = ko.Length - ko.IndexOf("√")
                             ElseIf ko.Substring(j, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, kkk + kk, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, kkk + kk, yy - 4)
@@ -713,6 +717,9 @@ Public Class Form52
                                 End If
                             End If
                         Next
+                        If ko.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, saigoya_x + kk, yy - 11, saigoya_x + kk + 15 * saigoya_suu - 7, yy - 11)
+                        End If
                         For j = 0 To kos.Length - 1
                             If kos.Substring(j, 1) >= "a" And kos.Substring(j, 1) <= "z" Then
                                 g3.DrawString(kos.Substring(j, 1), fonttype3, Brushes.Black, xx + ma + 5 + 15 * j, 23 + yy - 12 - 5 + 2)

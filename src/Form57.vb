@@ -606,6 +606,8 @@ Public Class Form57
         Dim xx3 As Integer
         Dim xx4 As Integer
         Dim rootx As Integer
+        Dim sqx As Integer
+        Dim sqn As Integer
         Dim rootend As Integer
         Dim pmx As Integer
         Dim rooto As Integer
@@ -757,6 +759,8 @@ Public Class Form57
                             xx3 = xx3 + 15 + 2
                             xx4 = 6
                             rooto = 2
+                            sqx = xx3
+                            sqn = xxstr.Length - xxstr.IndexOf("√")
                         ElseIf xxstr.Substring(i, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, CSng(xx3 + xx2), CSng(yy - 14))
                             g3.DrawString("-", fonttype1, Brushes.Black, CSng(xx3 + xx2), CSng(yy - 4))
@@ -778,6 +782,9 @@ Public Class Form57
                             End If
                         End If
                     Next
+                    If xxstr.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, sqx + xx2, yy - 11, sqx + xx2 + 15 * sqn - 7, yy - 11)
+                    End If
 
                     For i As Integer = 0 To yystr.Length - 1
                         If yystr.Substring(i, 1) >= "a" And yystr.Substring(i, 1) <= "z" Then

@@ -709,6 +709,8 @@ Public Class Form62
         Dim sk2 As Integer
         Dim sy1 As Integer
         Dim senx44 As Integer
+        Dim sx1 As Integer
+        Dim sy2 As Integer
         sukima = 40
         yy = 12 + yy
         suu2 = 0
@@ -873,6 +875,8 @@ Public Class Form62
                                                                                             sy1 = sy1 + 15 + 2
                                                                                             sk2 = 6
                                                                                             senx44 = 2
+                                                                                            sx1 = sy1
+                                                                                            sy2 = suu4.Length - suu4.IndexOf("√")
                                                                                         Else
                                                                                             If suu4.Substring(i2, 1) = "Æ" Then
                                                                                                 '±を表示する
@@ -899,6 +903,9 @@ Public Class Form62
                                                                                             End If
                                                                                         End If
                                                                                     Next
+                                                                                    If suu4.IndexOf("√") >= 0 Then
+                                                                                        g3.DrawLine(pen1b, sx1 + sukima4, yy - 11, sx1 + sukima4 + 15 * sy2 - 7, yy - 11)
+                                                                                    End If
                                                                                     For i2 = 0 To suu5.Length - 1
                                                                                         If suu5.Substring(i2, 1) >= "a" And suu5.Substring(i2, 1) <= "z" Then         '英字
                                                                                             g3.DrawString(suu5.Substring(i2, 1), fonttype3, Brushes.Black, xx + suu2 + 5 + 15 * i2, 23 + yy - 12 - 5 + 2)
