@@ -87,6 +87,19 @@ Module Program
         Next
         Dim sheet = Application.OpenForms(sheetName), answers = Application.OpenForms(answersName)
         Check(sel.Name & " makes " & sheetName & " and " & answersName & " from " & String.Join(" ", codes), fault = "" AndAlso sheet IsNot Nothing AndAlso answers IsNot Nothing AndAlso Drawn(Picture(sheet)) And Drawn(Picture(answers)), fault)
+
+        ' A blank slot gives an empty problem; the window must not loop for ever looking for a
+        ' different one. The watchdog ends the run as a failure if the click never returns.
+        Dim blank = sel.Name & " makes the sheets with slot 1 left blank"
+        SetText(sel, "ComboBox1", "")
+        Using watchdog As New Threading.Timer(Sub()
+                                                   Check(blank, False, "the click never returns")
+                                                   Console.WriteLine(passed & " passed, " & failed & " failed")
+                                                   Environment.Exit(1)
+                                               End Sub, Nothing, 30000, Threading.Timeout.Infinite)
+            Click(sel, "Button1")
+        End Using
+        Check(blank, s.mondai(1) = "" And s.mondai(2) <> "")
     End Sub
 
     ' A tile of the example window opens the generator on its type; tile 8 is type 7.
