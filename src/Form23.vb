@@ -135,10 +135,9 @@ Public Class Form23
     End Sub
 
     Public Sub gyou2(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
-        ' This local img hides the class field img inside this method. u draws on this 50x100
-        ' scratch tile, while g still draws on the field's page bitmap.
-        Dim img As New Bitmap(50, 100)
-        Dim u As Graphics = Graphics.FromImage(img)
+        ' u draws on this 50x100 scratch tile, imgu, while g draws on the page bitmap img.
+        Dim imgu As New Bitmap(50, 100)
+        Dim u As Graphics = Graphics.FromImage(imgu)
         'x :X座標
         'y :Y座標
         'st:文字列
@@ -195,7 +194,7 @@ Public Class Form23
                                 u.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                                 ' The tile is opaque white, so it paints over the whole 50x200
                                 ' area at this spot. Anything already drawn there is covered.
-                                g.DrawImage(img, xx + ex + 5, yy - 12, 50, 200)
+                                g.DrawImage(imgu, xx + ex + 5, yy - 12, 50, 200)
 
                                 ex += 11
                                 kaisuu += 1
@@ -203,21 +202,21 @@ Public Class Form23
                                 If Strings.Left(st, 1) = "Ì" Then
                                     u.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                     u.DrawString(")", fonttype1, Brushes.Black, -4, 0)
-                                    g.DrawImage(img, xx + ex + 3, yy - 12, 50, 200)
+                                    g.DrawImage(imgu, xx + ex + 3, yy - 12, 50, 200)
                                     ex += 14 - 5 + 3
                                     kaisuu += 1
                                 Else
                                     If Strings.Left(st, 1) = "Ú" Then
                                         u.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                         u.DrawString("{", fonttype1, Brushes.Black, -7, 0)
-                                        g.DrawImage(img, xx + ex + 5, yy - 12, 50, 200)
+                                        g.DrawImage(imgu, xx + ex + 5, yy - 12, 50, 200)
                                         ex += 11
                                         kaisuu += 1
                                     Else
                                         If Strings.Left(st, 1) = "Ù" Then
                                             u.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                             u.DrawString("}", fonttype1, Brushes.Black, -4, 0)
-                                            g.DrawImage(img, xx + ex + 3, yy - 12, 50, 200)
+                                            g.DrawImage(imgu, xx + ex + 3, yy - 12, 50, 200)
                                             ex += 14 - 5 + 3
                                             kaisuu += 1
                                         Else
@@ -309,7 +308,7 @@ Public Class Form23
                                                                         If Strings.Left(st, 1) = "¶" Then
                                                                             u.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                                             u.DrawString("√", fonttype1, Brushes.Black, -7, 0)
-                                                                            g.DrawImage(img, xx + ex + 5, yy - 12, 50, 180)
+                                                                            g.DrawImage(imgu, xx + ex + 5, yy - 12, 50, 180)
                                                                             g.FillRectangle(Brushes.White, xx + ex + 17, yy - 12, 8, 12)
                                                                             ex += 8 + 5
                                                                             kaisuu += 1
@@ -627,7 +626,7 @@ Public Class Form23
             st = st.Remove(0, 1)
         Next
         u.Dispose()
-        img.Dispose()
+        imgu.Dispose()
     End Sub
 
     ''' <summary>
@@ -635,9 +634,9 @@ Public Class Form23
     ''' through to be drawn as plain characters. Denominators have no ß, á or s6 handling.
     ''' </summary>
     Public Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
-        ' Local scratch tile for the tall brackets. It hides the field img inside this method.
-        Dim img As New Bitmap(50, 100)
-        Dim u As Graphics = Graphics.FromImage(img)
+        ' Local scratch tile for the tall brackets.
+        Dim imgu As New Bitmap(50, 100)
+        Dim u As Graphics = Graphics.FromImage(imgu)
         'x :X座標
         'y :Y座標
         'st:文字列
@@ -671,7 +670,7 @@ Public Class Form23
                     If Strings.Left(st, 1) = "Í" Then
                         u.FillRectangle(Brushes.White, 0, 0, 50, 100)
                         u.DrawString("(", fonttype1, Brushes.Black, -7, 0)
-                        g3.DrawImage(img, xx + ex + 5, yy - 12, 50, 200)
+                        g3.DrawImage(imgu, xx + ex + 5, yy - 12, 50, 200)
 
                         ex += 11
                         kaisuu += 1
@@ -679,21 +678,21 @@ Public Class Form23
                         If Strings.Left(st, 1) = "Ì" Then
                             u.FillRectangle(Brushes.White, 0, 0, 50, 100)
                             u.DrawString(")", fonttype1, Brushes.Black, -4, 0)
-                            g3.DrawImage(img, xx + ex + 3, yy - 12, 50, 200)
+                            g3.DrawImage(imgu, xx + ex + 3, yy - 12, 50, 200)
                             ex += 14 - 5 + 3
                             kaisuu += 1
                         Else
                             If Strings.Left(st, 1) = "Ú" Then
                                 u.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                 u.DrawString("{", fonttype1, Brushes.Black, -7, 0)
-                                g3.DrawImage(img, xx + ex + 5, yy - 12, 50, 200)
+                                g3.DrawImage(imgu, xx + ex + 5, yy - 12, 50, 200)
                                 ex += 11
                                 kaisuu += 1
                             Else
                                 If Strings.Left(st, 1) = "Ù" Then
                                     u.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                     u.DrawString("}", fonttype1, Brushes.Black, -4, 0)
-                                    g3.DrawImage(img, xx + ex + 3, yy - 12, 50, 200)
+                                    g3.DrawImage(imgu, xx + ex + 3, yy - 12, 50, 200)
                                     ex += 14 - 5 + 3
                                     kaisuu += 1
                                 Else
@@ -959,7 +958,7 @@ Public Class Form23
             st = st.Remove(0, 1)
         Next
         u.Dispose()
-        img.Dispose()
+        imgu.Dispose()
     End Sub
 
     ''' <summary>

@@ -160,8 +160,8 @@ Public Class Form57
     End Sub
     Public Sub gyou2(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         ' ByVal x As Integer, ByVal y As Integer, ByVal st As String, st をxyの座標に表示する。 su(1行に表示する字数の半分）改行には対応していない。
-        Dim img As Bitmap = New Bitmap(50, 100)
-        Dim dg As Graphics = Graphics.FromImage(img)
+        Dim imgd As Bitmap = New Bitmap(50, 100)
+        Dim dg As Graphics = Graphics.FromImage(imgd)
         Dim rutoFlag As Boolean = False
         Dim rutoLine As Boolean = False
 
@@ -229,25 +229,25 @@ Public Class Form57
                 dg.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 ' The 50x100 scratch glyph is drawn into a 50x200 box, which stretches it to twice
                 ' its height. That way one bracket spans both rows of a fraction.
-                g.DrawImage(img, xx + xx1 + 5, yy - 12, 50, 200)
+                g.DrawImage(imgd, xx + xx1 + 5, yy - 12, 50, 200)
                 xx1 = xx1 + 11
                 modx = modx + 1
             ElseIf Strings.Left(st, 1) = "Ì" Then 'ha
                 dg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 dg.DrawString(")", fonttype1, Brushes.Black, -4, 0)
-                g.DrawImage(img, xx + xx1 + 3, yy - 12, 50, 200)
+                g.DrawImage(imgd, xx + xx1 + 3, yy - 12, 50, 200)
                 xx1 = xx1 + 14 - 5 + 3
                 modx = modx + 1
             ElseIf Strings.Left(st, 1) = "Ú" Then 'ia
                 dg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 dg.DrawString("{", fonttype1, Brushes.Black, -7, 0)
-                g.DrawImage(img, xx + xx1 + 5, yy - 12, 50, 200)
+                g.DrawImage(imgd, xx + xx1 + 5, yy - 12, 50, 200)
                 xx1 = xx1 + 11
                 modx = modx + 1
             ElseIf Strings.Left(st, 1) = "Ù" Then 'ha
                 dg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 dg.DrawString("}", fonttype1, Brushes.Black, -4, 0)
-                g.DrawImage(img, xx + xx1 + 3, yy - 12, 50, 200)
+                g.DrawImage(imgd, xx + xx1 + 3, yy - 12, 50, 200)
                 xx1 = xx1 + 14 - 5 + 3
                 modx = modx + 1
             ElseIf Strings.Left(st, 1) = "&" Then
@@ -318,7 +318,7 @@ Public Class Form57
             ElseIf Strings.Left(st, 1) = "¶" Then '√
                 dg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 dg.DrawString("√", fonttype1, Brushes.Black, -7, 0)
-                g.DrawImage(img, xx + xx1 + 5, yy - 12, 50, 180)   '√
+                g.DrawImage(imgd, xx + xx1 + 5, yy - 12, 50, 180)   '√
                 g.FillRectangle(Brushes.White, xx + xx1 + 17, yy - 12, 8, 12)
                 xx1 = xx1 + 13
                 modx = modx + 1
@@ -588,7 +588,7 @@ Public Class Form57
             st = st.Remove(0, 1)
         Next
         dg.Dispose()
-        img.Dispose()
+        imgd.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same markers and wrap rules as gyou2 but draws on g3 (img3). Þ, Ý, ¶, ß and á are
@@ -596,8 +596,8 @@ Public Class Form57
     ''' </summary>
     Public Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         ' ByVal x As Integer, ByVal y As Integer, ByVal st As String, st をxyの座標に表示する。 su(1行に表示する字数の半分）改行には対応していない。
-        Dim img As Bitmap = New Bitmap(50, 100)
-        Dim dg As Graphics = Graphics.FromImage(img)
+        Dim imgd As Bitmap = New Bitmap(50, 100)
+        Dim dg As Graphics = Graphics.FromImage(imgd)
 
         Dim yy1 As Integer
         Dim lastx As Integer
@@ -644,25 +644,25 @@ Public Class Form57
             ElseIf Strings.Left(st, 1) = "Í" Then 'ia
                 dg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 dg.DrawString("(", fonttype1, Brushes.Black, -7, 0)
-                g3.DrawImage(img, xx + xx1 + 5, yy - 12, 50, 200)
+                g3.DrawImage(imgd, xx + xx1 + 5, yy - 12, 50, 200)
                 xx1 = xx1 + 11
                 modx = modx + 1
             ElseIf Strings.Left(st, 1) = "Ì" Then 'ha
                 dg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 dg.DrawString(")", fonttype1, Brushes.Black, -4, 0)
-                g3.DrawImage(img, xx + xx1 + 3, yy - 12, 50, 200)
+                g3.DrawImage(imgd, xx + xx1 + 3, yy - 12, 50, 200)
                 xx1 = xx1 + 14 - 5 + 3
                 modx = modx + 1
             ElseIf Strings.Left(st, 1) = "Ú" Then 'ia
                 dg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 dg.DrawString("{", fonttype1, Brushes.Black, -7, 0)
-                g3.DrawImage(img, xx + xx1 + 5, yy - 12, 50, 200)
+                g3.DrawImage(imgd, xx + xx1 + 5, yy - 12, 50, 200)
                 xx1 = xx1 + 11
                 modx = modx + 1
             ElseIf Strings.Left(st, 1) = "Ù" Then 'ha
                 dg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 dg.DrawString("}", fonttype1, Brushes.Black, -4, 0)
-                g3.DrawImage(img, xx + xx1 + 3, yy - 12, 50, 200)
+                g3.DrawImage(imgd, xx + xx1 + 3, yy - 12, 50, 200)
                 xx1 = xx1 + 14 - 5 + 3
                 modx = modx + 1
             ElseIf Strings.Left(st, 1) = "&" Then 'ハとエの代わり
@@ -885,7 +885,7 @@ Public Class Form57
             st = st.Remove(0, 1)
         Next
         dg.Dispose()
-        img.Dispose()
+        imgd.Dispose()
 
     End Sub
 
